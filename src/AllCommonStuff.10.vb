@@ -2,7 +2,6 @@ Imports System.IO
 Imports Microsoft.Office.Interop.Excel
 
 Partial Module AllCommonStuff
-    Public SomethingPrinted As Short
 
     Public Sub MainWrapup()
         Dim s As String = ""
@@ -96,13 +95,13 @@ QuickEnd:
         End If
         XLWB.Close()
         ' Worksheets and workbook are released before Quit so the Excel process can exit.
-        Runtime.InteropServices.Marshal.ReleaseComObject(XLWS)
-        If XLWS2 IsNot Nothing Then Runtime.InteropServices.Marshal.ReleaseComObject(XLWS2) : XLWS2 = Nothing
-        Runtime.InteropServices.Marshal.ReleaseComObject(XLWB)
+        ReleaseExcelObject(XLWS)
+        If XLWS2 IsNot Nothing Then ReleaseExcelObject(XLWS2) : XLWS2 = Nothing
+        ReleaseExcelObject(XLWB)
         XLWS = Nothing
         XLWB = Nothing
         XLAPP.Quit()
-        Runtime.InteropServices.Marshal.ReleaseComObject(XLAPP)
+        ReleaseExcelObject(XLAPP)
         XLAPP = Nothing
         ExcelFileOpen = 0
         iRslt = -1
@@ -133,6 +132,14 @@ BumPFileSave:
         sHdg = "Saving Excel file"
         iMsgR = MsgBox(sTxt, MsgBoxStyle.OkOnly, sHdg)
         ExcelFile = 0
+    End Sub
+
+    ''' <summary>
+    ''' Releases an Excel object when it is a COM object; Marshal.ReleaseComObject refuses any other
+    ''' object (such as Excel's stand-in under Mono) with an ArgumentException.
+    ''' </summary>
+    Public Sub ReleaseExcelObject(ByVal XLObject As Object)
+        If Runtime.InteropServices.Marshal.IsComObject(XLObject) Then Runtime.InteropServices.Marshal.ReleaseComObject(XLObject)
     End Sub
 
 End Module

@@ -30,14 +30,11 @@ Partial Module AllCommonStuff
     Public SelectedListName As String = ""
     Public SelectedListText As String = ""
     Public ShipDirection As String = ""
-    Public UseInteractive As Int16
-    Public UseStatic As Int16  'UseStatic=-1,UseInteractive=0: UseStatic=0,UseInteractive=-1
 
     Public APITokens As MYOBCloudTokens = Nothing
     Public APICredentials As New CompanyFileCredentials("", "")
     Public APICompanyFileService As CompanyFileService = New CompanyFileService(APIConfig, Nothing, APITokens)
 
-    Public ShippingFile As String
     Public AccountTypeNbr As Int16 = 0
     Public ActivitySub As Int16 = 0
     Public AllEntries As Int16 = 0
@@ -149,10 +146,6 @@ Partial Module AllCommonStuff
     Public TotServiceSub As Int16 = 0
 
 
-    Public RGBC1 As Int16
-    Public RGBC2 As Int16
-    Public RGBC3 As Int16
-    Public ShowFiles As Int16
 
     ''' <summary>
     ''' Chooses the data folder first, then loads saved settings, then fills defaults. ReadINIFile
@@ -218,6 +211,7 @@ ErrHandler:
     ''' </summary>
     Public Sub LoadSystemDetails()
         RunMode = "Demo"
+        WinDateFormat = If(Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern.StartsWith("d"), "DMY", "MDY")
         CrLf = vbCrLf
         ' The month arrays are used from index 1 to 12. Index 0 is declared but left empty.
         Mths(1) = "Jan"

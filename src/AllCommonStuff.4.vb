@@ -14,34 +14,6 @@ Imports System.Text.RegularExpressions.Regex
 
 Partial Module AllCommonStuff
 
-    Public IncludeInactiveCustomers As Short
-    Public IncludeInvoices As Short
-    Public IncludeSales As Short
-    Public IncludeSalesPerson As Short
-    Public IncludeShippingRecords As Short
-    Public IncludeShipVia As Short
-
-    ''' <summary>
-    ''' The Sort flags are Boolean while most Include and Use flags are Short. AssignValue converts
-    ''' the two kinds differently, so changing a flag's type changes which saved text it accepts.
-    ''' </summary>
-    Public SortByGroup As Boolean
-    Public SortbyItem As Boolean
-    Public SortbyJob As Boolean
-    Public SortByLocation As Boolean
-    Public SortbyLocnItem As Boolean
-    Public SortbyName As Boolean
-    Public SortbyOrder As Boolean
-    Public UseOneShipRecord As Short
-    Public UseManyShipRecords As Short
-
-    Public SalesAreMonthly As Short
-
-    Public PriorSalesFile As String
-    Public PurchImportPath As String
-    Public PurchImportFile As String
-    Public ShippingPath As String
-
 
     ''' <summary>
     ''' Applies one "name=value" line to the matching option. Each If is tested in turn with no

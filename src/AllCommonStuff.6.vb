@@ -1,15 +1,6 @@
 Partial Module AllCommonStuff
 
-    Public ExcelFile, FirstMonth, FmtBrktFound, FmtDecimals,
-           FmtDlsn, FmtLen, FstMthPd, FstMthYtd, FstYear,
-           iMsgR, iNbr, iRslt,
-           LstMthPd, LstYear, NbrMthsPd,
-           NbrMthsYtd, NbrWdth, PrintToFile, PrintToPrinter,
-           SpacesforZeros As Int16
-
-    Public Mths() As String,
-           Months() As String, ReportDate As String, RptNo As String,
-           FmtStr As String, sX As String
+    Public ExcelFile As Int16
 
     Sub AddFileDateTime(ByRef sOldFile As String, ByRef sNewFile As String, ByRef sDataName As String)
         Dim sDate, sTime, sPos1, sPos2 As String

@@ -11,8 +11,7 @@ Imports MYOB.AccountRightLive.SDK.Services
 Imports MYOB.AccountRightLive.SDK.Services.Company
 
 Partial Module AllCommonStuff
-    Public sMM, sDD, sEndFY, sEndMYOBYearYMD, sEndYMD, sFromDate, sFromYMD, sODBCStartDate, sAPIFromDate, sAPIToDate, _
-        sAPIFromDateLessOne, sAPIToDatePlusOne, sStartFY, sToDate, sToYMD, sTxt, sStartMYOBYearYMD, sStartYMD As String
+    Public sMM As String
 
     ''' <summary>
     ''' Rebuilds sEndYMD as yyyyMMdd from sEndFY. The day always comes from MthDays, so a typed day

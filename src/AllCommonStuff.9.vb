@@ -3,7 +3,6 @@ Imports Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6
 
 Partial Module AllCommonStuff
 
-    Public ShowPrtDialog As Short
 
     ''' <summary>
     ''' Writes the report heading to the printer or the worksheet. It also advances XLRow and

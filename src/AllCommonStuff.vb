@@ -46,7 +46,7 @@ Partial Module AllCommonStuff
     Public BudgetVal, BudgetGP, BudgetMthVal, BudgetMthGP, BudgetYtdVal, BudgetYtdGP, BuyPrice As Decimal
     Public CalculatePCSales, CanCombineJobs As Short, CardType, CarrierIn, CarrierOut As String, CashBasis As Short
     Public CatgyFromCode, CatgyToCode, CatgyFromName, CatgyToName, CentsLitreRates As String, CentsLessLimit, CentsOverLimit, CentsLimit As Decimal
-    Public CheckFromDate, CheckToDate, CheckToDatePlusOne As String, CheckQtyOH, CheckValOH As Decimal, CheckSaleDates, CheckShippingFile, Lorlaro As Short
+    Public CheckFromDate, CheckToDate, CheckToDatePlusOne As String, CheckQtyOH, CheckValOH As Decimal, CheckSaleDates, CheckShippingFile, Lorlaro, Clearwater As Short
     Public ClosedSalesOnly, ClosedSalesOnlyCP, ClosedSalesOnlyITS, ClosedSalesOnlyITP As Boolean
     Public ColumnYear() As String, ColumnIsMonth() As Short, ColumnMthName() As String, ColumnMonth() As Short, CommissionRate, CommissionValue As Decimal
     Public CompanyAddress, CompanyName, CompanyAbbrev, CompanyFileName, CompanyFileNumber, CompanyFileVersion, CompanyFileProduct, CompanySerialNumber, CompanyFileType As String
@@ -145,6 +145,8 @@ Partial Module AllCommonStuff
     ''' <summary>
     ''' All twenty-five sort flags are Boolean through the final As. Each is a separate variable,
     ''' and nothing in these declarations stops several from being True at once.
+    ''' The Sort flags are Boolean while most Include and Use flags are Short. AssignValue converts
+    ''' the two kinds differently, so changing a flag's type changes which saved text it accepts.
     ''' </summary>
     Public SortbyCustID, SortbyCustItem, SortbyDate, SortbyDueDate, SortbyPrmDate, SortByProfit, SortByGroup, SortbyIncrease, SortByInvoice, SortbyItem, _
         SortbyItemCode, SortbyItemName, SortbyJob, SortByLocation, SortbyLocnItem, SortByMargin, SortbyName, SortbyOrder, SortbyReference, SortbySales, _

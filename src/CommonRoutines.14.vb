@@ -2,7 +2,7 @@ Imports MYOB.AccountRight.SDK.Contracts.Version2
 Imports MYOB.AccountRight.SDK.Services
 Imports MYOB.AccountRight.SDK.Services.Sale
 
-Module CommonRoutines
+Partial Module CommonRoutines
     Private sDatePaid As String
     Private sLastPaid As String
     Public Sub ReadAPI_Item_Purchase_Orders()

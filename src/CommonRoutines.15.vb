@@ -108,7 +108,7 @@ Partial Module CommonRoutines
                 ProgressShowing = True
             End If
 
-            sCardUID = CStr(invoice.Customer.UID)
+            sCardUID = invoice.Customer.UID.ToString
             CardSub = 0
             CardSub = BinarySearch(MainCrdUID, sCardUID, TotMainCrdSub)
             ' Invoices whose customer is not found are skipped and not counted in RecCount.

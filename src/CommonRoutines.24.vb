@@ -319,12 +319,12 @@ MissingLine:
 
         ' Each COM object is released and Excel is quit so no hidden Excel process keeps the file
         ' open.
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(XLWS)
+        ReleaseExcelObject(XLWS)
         XLWB.Close()
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(XLWB)
+        ReleaseExcelObject(XLWB)
         XLWB = Nothing
         XLApp.Quit()
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(XLApp)
+        ReleaseExcelObject(XLApp)
         XLApp = Nothing
 
     End Sub

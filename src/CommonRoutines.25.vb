@@ -183,12 +183,12 @@ SkipRead:
 
         ' The worksheet, the workbook and the application are each released, and the workbook is
         ' closed and Excel quit, so no Excel process stays open after the read.
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(XLWS)
+        ReleaseExcelObject(XLWS)
         XLWB.Close()
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(XLWB)
+        ReleaseExcelObject(XLWB)
         XLWB = Nothing
         XLAPP.Quit()
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(XLAPP)
+        ReleaseExcelObject(XLAPP)
         XLAPP = Nothing
 
     End Sub

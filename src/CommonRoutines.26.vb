@@ -22,28 +22,28 @@ Partial Module CommonRoutines
                     CurrencyIsLocal = True
                     XExchRate = 1
                 End If
-                BaseCurrency = ECurrency.NZ
+                BaseCurrency = ECurrency.NZD
             End If
             If UserCountry = "AUS" Then
                 If sCrtForeignCode = "AUD" Then
                     CurrencyIsLocal = True
                     XExchRate = 1
                 End If
-                BaseCurrency = ECurrency.AU
+                BaseCurrency = ECurrency.AUD
             End If
             '   now deal with everybody else
-            If sCrtForeignCode = "AUD" Then RequestedCurrency = ECurrency.AU
-            If sCrtForeignCode = "CAD" Then RequestedCurrency = ECurrency.CA
+            If sCrtForeignCode = "AUD" Then RequestedCurrency = ECurrency.AUD
+            If sCrtForeignCode = "CAD" Then RequestedCurrency = ECurrency.CAD
             If sCrtForeignCode = "CHF" Then RequestedCurrency = ECurrency.CHF
             If sCrtForeignCode = "CNY" Then RequestedCurrency = ECurrency.CNY
             If sCrtForeignCode = "EUR" Then RequestedCurrency = ECurrency.EUR
             If sCrtForeignCode = "FJD" Then RequestedCurrency = ECurrency.FJD
-            If sCrtForeignCode = "GBP" Then RequestedCurrency = ECurrency.GB
+            If sCrtForeignCode = "GBP" Then RequestedCurrency = ECurrency.GBP
             If sCrtForeignCode = "HKD" Then RequestedCurrency = ECurrency.HKD
             If sCrtForeignCode = "JPY" Then RequestedCurrency = ECurrency.JPY
-            If sCrtForeignCode = "NZD" Then RequestedCurrency = ECurrency.NZ
+            If sCrtForeignCode = "NZD" Then RequestedCurrency = ECurrency.NZD
             If sCrtForeignCode = "SGD" Then RequestedCurrency = ECurrency.SGD
-            If sCrtForeignCode = "USD" Then RequestedCurrency = ECurrency.US
+            If sCrtForeignCode = "USD" Then RequestedCurrency = ECurrency.USD
             If sCrtForeignCode = "VND" Then RequestedCurrency = ECurrency.VND
             If sCrtForeignCode = "WST" Then RequestedCurrency = ECurrency.WST
             If Not CurrencyIsLocal Then
@@ -69,27 +69,27 @@ Partial Module CommonRoutines
                     CurrencyIsLocal = True
                     XExchRate = 1
                 End If
-                RequestedCurrency = ECurrency.NZ
+                RequestedCurrency = ECurrency.NZD
             End If
             If UserCountry = "AUS" Then
                 If sCrtForeignCode = "AUD" Then
                     CurrencyIsLocal = True
                     XExchRate = 1
                 End If
-                RequestedCurrency = ECurrency.AU
+                RequestedCurrency = ECurrency.AUD
             End If
-            If sCrtForeignCode = "AUD" Then BaseCurrency = ECurrency.AU
-            If sCrtForeignCode = "CAD" Then BaseCurrency = ECurrency.CA
+            If sCrtForeignCode = "AUD" Then BaseCurrency = ECurrency.AUD
+            If sCrtForeignCode = "CAD" Then BaseCurrency = ECurrency.CAD
             If sCrtForeignCode = "CHF" Then BaseCurrency = ECurrency.CHF
             If sCrtForeignCode = "CNY" Then BaseCurrency = ECurrency.CNY
             If sCrtForeignCode = "EUR" Then BaseCurrency = ECurrency.EUR
             If sCrtForeignCode = "FJD" Then BaseCurrency = ECurrency.FJD
-            If sCrtForeignCode = "GBP" Then BaseCurrency = ECurrency.GB
+            If sCrtForeignCode = "GBP" Then BaseCurrency = ECurrency.GBP
             If sCrtForeignCode = "HKD" Then BaseCurrency = ECurrency.HKD
             If sCrtForeignCode = "JPY" Then BaseCurrency = ECurrency.JPY
-            If sCrtForeignCode = "NZD" Then BaseCurrency = ECurrency.NZ
+            If sCrtForeignCode = "NZD" Then BaseCurrency = ECurrency.NZD
             If sCrtForeignCode = "SGD" Then BaseCurrency = ECurrency.SGD
-            If sCrtForeignCode = "USD" Then BaseCurrency = ECurrency.US
+            If sCrtForeignCode = "USD" Then BaseCurrency = ECurrency.USD
             If sCrtForeignCode = "VND" Then BaseCurrency = ECurrency.VND
             If sCrtForeignCode = "WST" Then BaseCurrency = ECurrency.WST
             If Not CurrencyIsLocal Then

@@ -20,7 +20,7 @@ Imports Newtonsoft
 Imports Newtonsoft.Json
 
 
-Module CommonRoutines
+Partial Module CommonRoutines
 
     Public Sub BuildCustomLists()
 

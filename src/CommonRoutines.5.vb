@@ -37,7 +37,7 @@ Partial Module CommonRoutines
 
         ' This cuts the shared sXDate itself to at most 10 characters, not just the stored copy.
         ' Shorter values pass unchanged.
-        sXDate = Left(sXDate, 10)
+        sXDate = Strings.Left(sXDate, 10)
 
         SmplType(TotSimpleSub) = sXTypeID
         SmplItemSub(TotSimpleSub) = ItemSub

@@ -242,7 +242,7 @@ Public Class FilterITSVOL
 
     End Sub
 
-    Private Sub CmdFilter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CmdFilter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdFilter.Click
         GroupType = "I"
         DefineGroupODBC.ShowDialog()
 

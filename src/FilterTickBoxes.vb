@@ -59,6 +59,7 @@ Friend Class FilterTickBoxes
                 If CurrentArray = "INDPS" Then AllCommonStuff.AryTBItemSelected(TBItemSub) = -1
                 If CurrentArray = "INVAVL" Then AllCommonStuff.AryTBItemSelected(TBItemSub) = -1
                 If CurrentArray = "INVAVL-SUPPL" Then AllCommonStuff.AryTBListSelected(TBItemSub) = -1
+                If CurrentArray = "INVDTL" Then AllCommonStuff.AryTBItemSelected(TBItemSub) = -1
                 If CurrentArray = "INVLDC" Then AllCommonStuff.AryTBItemSelected(TBItemSub) = -1
                 If CurrentArray = "INVLCN" Then AllCommonStuff.AryTBItemSelected(TBItemSub) = -1
                 If CurrentArray = "INVTFR" Then AllCommonStuff.AryTBItemSelected(TBItemSub) = -1

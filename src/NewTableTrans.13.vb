@@ -11,7 +11,7 @@ Imports System.Security.Policy
 ''' through module-level and global variables, so each step sets them before calling
 ''' UpdateInvoiceLine.
 ''' </summary>
-Module NewTableTrans
+Partial Module NewTableTrans
 
     Private TranInv_Amt() As Decimal
     Private TranInv_ItemUID() As String

@@ -833,15 +833,14 @@ Report_INVLNDCST_1920:
                 sXDate = sTodaysDate
                 '   get the Broker reference (can have more than one selected)
                 sX = ""
-                For BKSub = 1 To TotBrokerSub
-                    If AryTBItemSelected(BKSub) = 0 Then GoTo Report_INVLNDCST_2040
-                    sX = BrokerSupplInvNo(BKSub) & " " & DateOfBrokerInv
+                For BKSub = 1 To TotBKTranSub
+                    sX = BrokerTranSupplInvNo(BKSub) & " " & DateOfBrokerInv
 Report_INVLNDCST_2040:
                 Next BKSub
 
                 ' The memo carries the import and broker references so the adjustment can be
                 ' traced back to both bills.
-                sCrtMemo = "Cargo Manager Adjustment for PCH " & sSelectedSupplInvNo & " " & DateOfImportInv & " LC " & sX
+                sCrtMemo = "Cargo Manager Adjustment for PCH " & ArySupplInvNo(ArySub) & " " & DateOfImportInv & " LC " & sX
                 XCatgyGuid = BrokerTranCatgyUID(BKTranSub)
                 SetupAdjHeader()
                 HeaderSet = True

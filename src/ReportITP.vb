@@ -211,7 +211,7 @@ Partial Module ReportITP
             If IncludeSales Then InclSales = -1 Else InclSales = 0
             If IncludeGSTCol Then N = 0
             IncludeUnitSales = IncludeUnitSales
-            UnitSalePeriod = FilterITSC.UnitSalePeriod
+            UnitSalePeriod = FilterITSM.UnitSalePeriod
             If FilterITSM.DeductionFormat Then
                 DeductionFormat = -1
                 DeductionAmount = DefineDeduction.DeductionAmount : sDeductionName = DefineDeduction.DeductionName

@@ -196,7 +196,7 @@ Partial Module ReportReOrder_S
         ' DateSetFlag is set just before each reader, so these reads must keep their order.
         DateSetFlag = "ORDERS"
 
-        ReadSaleOrders() 'which will then set this array
+        ReadSalesOrders() 'which will then set this array
         If EscapeKeyPressed = True Then Exit Sub
 
         If UseSales <> 0 Then

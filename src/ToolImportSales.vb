@@ -738,12 +738,12 @@ show_acct5:
 ' The worksheet, then the workbook, then the application are released and closed, so that no Excel
 ' instance is left running.
 Close_Excel_file:
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(XLWS)
+        ReleaseExcelObject(XLWS)
         XLWB.Close()
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(XLWB)
+        ReleaseExcelObject(XLWB)
         XLWB = Nothing
         XLAPP.Quit()
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(XLAPP)
+        ReleaseExcelObject(XLAPP)
         XLAPP = Nothing
 Close_File:
         FileClose(1)

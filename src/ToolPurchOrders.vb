@@ -924,12 +924,12 @@ Module ToolPurchOrders
 
         ' Releases the COM objects and quits Excel so no hidden Excel process is left after the
         ' file is read.
-        Runtime.InteropServices.Marshal.ReleaseComObject(XLWS)
+        ReleaseExcelObject(XLWS)
         XLWB.Close()
-        Runtime.InteropServices.Marshal.ReleaseComObject(XLWB)
+        ReleaseExcelObject(XLWB)
         XLWB = Nothing
         XLAPP.Quit()
-        Runtime.InteropServices.Marshal.ReleaseComObject(XLAPP)
+        ReleaseExcelObject(XLAPP)
         XLAPP = Nothing
 
     End Sub

@@ -1,0 +1,65 @@
+''' <summary>
+''' Dates and options for the active re-order report. ReOrder_Active_Module has already set
+''' sFromDate and sToDate (the last 12 whole months, dd/MM/yyyy) before it shows this form; the
+''' chosen dates replace them, and UseSales, UseBuiltItems and IncludeAllItems are set on OK.
+''' </summary>
+Public Class FilterReOrderSingle
+
+    Private Sub FilterReOrderSingle_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.VisibleChanged
+        Dim FirstOfMonth As Date
+
+        If Not Me.Visible Then Exit Sub
+        ' Defaults to the 12 whole months before this one, as SetStartDates does.
+        FirstOfMonth = DateSerial(Today.Year, Today.Month, 1)
+        DtpFrom.Value = ParseDMY(sFromDate, FirstOfMonth.AddYears(-1))
+        DtpTo.Value = ParseDMY(sToDate, FirstOfMonth.AddDays(-1))
+
+        ' With neither source chosen before, sales are used.
+        ChkSales.Checked = (UseSales <> 0 Or UseBuiltItems = 0)
+        ChkBuilt.Checked = (UseBuiltItems <> 0)
+        ChkAllItems.Checked = (IncludeAllItems <> 0)
+    End Sub
+
+    ''' <summary>
+    ''' Reads a dd/MM/yyyy date by position, as the report module does; anything else gives the
+    ''' default.
+    ''' </summary>
+    Private Function ParseDMY(ByVal sDate As String, ByVal DefaultDate As Date) As Date
+        Dim DD, MM, YY As Integer
+        If sDate Is Nothing OrElse Len(sDate) < 10 Then Return DefaultDate
+        DD = Val(Mid(sDate, 1, 2))
+        MM = Val(Mid(sDate, 4, 2))
+        YY = Val(Mid(sDate, 7, 4))
+        If DD < 1 Or DD > 31 Or MM < 1 Or MM > 12 Or YY < 1900 Then Return DefaultDate
+        If DD > Date.DaysInMonth(YY, MM) Then Return DefaultDate
+        Return New Date(YY, MM, DD)
+    End Function
+
+    Private Sub CmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOK.Click
+        If DtpFrom.Value.Date > DtpTo.Value.Date Then
+            iMsgR = MsgBox("The From date must not be after the To date", MsgBoxStyle.OkOnly, "Dates")
+            Exit Sub
+        End If
+
+        ' The module reads these dates by character position as dd/MM/yyyy.
+        sFromDate = DtpFrom.Value.ToString("dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture)
+        sToDate = DtpTo.Value.ToString("dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture)
+        FromDateX = sFromDate
+        ToDateX = sToDate
+        SetDatesForODBC(sFromDate, sToDate, sODBCStartDate, sAPIFromDate, sAPIToDate, sFromYMD, sToYMD, sStartFY, sEndFY, sStartYMD, sEndYMD, ReportDate)
+        GetFlippedDates(sFromDate, sToDate, sFlippedFromDate, sFlippedToDate, sFlippedStartFinYear, sFlippedEndFinYear)
+
+        ' CShort gives -1 for a ticked box and 0 otherwise, the values the report tests.
+        UseSales = CShort(ChkSales.Checked)
+        UseBuiltItems = CShort(ChkBuilt.Checked)
+        IncludeAllItems = CShort(ChkAllItems.Checked)
+
+        ExitOkay = True
+        Me.Close()
+    End Sub
+
+    Private Sub CmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdCancel.Click
+        ExitOkay = False
+        Me.Close()
+    End Sub
+End Class

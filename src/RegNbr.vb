@@ -1,0 +1,6 @@
+''' <summary>
+''' Registration state read at start-up.
+''' </summary>
+Module RegNbr
+    Public LockTest As Short
+End Module
