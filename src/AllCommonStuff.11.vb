@@ -136,6 +136,7 @@ Partial Module AllCommonStuff
         PrintLine(1, "VolumeListNbr=" & CStr(VolumeListNbr))
         PrintLine(1, "YearStarts=" & YearStarts)
         PrintLine(1, "DebugMode=" & DebugMode)
+        PrintLine(1, "ExchangeRateAddress=" & ExchangeRateAddress)
         PrintLine(1, "PriorSalesPath=" & PriorSalesPath)
         PrintLine(1, "PriorSalesFile=" & PriorSalesFile)
         PrintLine(1, "PurchImportPath=" & PurchImportPath)

@@ -12,6 +12,7 @@ Partial Module AllCommonStuff
     Public ColumnType As String = ""
     Public CurrencyCodeFound(30) As String
     Public DebugMode As String = ""
+    Public ExchangeRateAddress As String = "" ' settings key: another address for the exchange-rate service
     Public sBgtAcNbr As String = ""
     Public IDFDescr(26) As String 'Descriptions of up to 26 ID Flags
     Public MthDays(12) As Int16
@@ -391,6 +392,7 @@ ErrHandler:
         CustomListsCustomerLoaded = False
         CustomListsSupplierLoaded = False
         CustomListsItemLoaded = False
+        CustomListsLoaded = False
         FullItemsHaveBeenRead = False
         ShowFiles = 0
         TotListSub = 0

@@ -410,6 +410,10 @@ Partial Module AllCommonStuff
             DebugMode = sValue
         End If
 
+        If sParameter = "ExchangeRateAddress" Then
+            ExchangeRateAddress = sValue
+        End If
+
         If sParameter = "PriorSalesPath" Then
             PriorSalesPath = sValue
         End If

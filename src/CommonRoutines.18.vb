@@ -104,7 +104,7 @@ Partial Module CommonRoutines
             For LineNbr = 0 To Sale.Lines.Count - 1
                 If Sale.Lines(LineNbr).Total = 0 Then GoTo NxtLine
                 If Left(Sale.Lines(LineNbr).Type.ToString, 1) <> "T" Then GoTo NxtLine
-                AcSub = 0 : TrnInclAmt = 0 : TrnExclAmt = 0
+                AcSub = 0 : TrnInclAmt = 0 : TrnExclAmt = 0 : XCOS = 0
                 Try
                     sCrtAcCode = sIncomeAcCode : AcSub = BinarySearch(AcCode, sCrtAcCode, TotAcSub)
                 Catch ex As Exception : AcSub = 0

@@ -71,6 +71,11 @@ Partial Module CommonRoutines
         RecCount = 0
         SheetNbr = 1
         Started = 0
+        ' The heading columns are found afresh in each file.
+        ShipRecordTypeCol = 0 : ShipShipmentNoCol = 0 : ShipOrderNoCol = 0 : ShipStatusCol = 0 : ShipContainerNoCol = 0 : ShipArrivalPortCol = 0 : ShipArrivalDateCol = 0
+        ShipConsignNoCol = 0 : ShipDateStartedCol = 0 : ShipDeparturePortCol = 0 : ShipDepartureDateCol = 0 : ShipInvoiceNoCol = 0 : ShipInvoiceAmountCol = 0 : ShipInwardsNoCol = 0
+        ShipLastChangeCol = 0 : ShipNotesCol = 0 : ShipReceiveWareHouseCol = 0 : ShipReceiveDateCol = 0 : ShipShipCompanyCol = 0 : ShipStaffNameCol = 0 : ShipSupplierCol = 0
+        ShipTotalCol = 0 : ShipValueInCol = 0 : ShipValueInEurosCol = 0 : ShipVesselNameCol = 0 : ShipVoyageNoCol = 0 : ShipWeightCol = 0
 
         ' A missing file returns before Excel is started, so the cleanup below is only reached
         ' with an open workbook.
@@ -178,7 +183,8 @@ Partial Module CommonRoutines
                     ShipStaffName(TotShipSub) = ExcelField(ShipStaffNameCol)
                     ShipSupplier(TotShipSub) = ExcelField(ShipSupplierCol)
                     ShipShipCompany(TotShipSub) = ExcelField(ShipShipCompanyCol)
-                    ShipTotal(TotShipSub) = ExcelField(ShipTotalCol)
+                    ' A blank Total has become "Unknown" above, which Val reads as 0.
+                    ShipTotal(TotShipSub) = Val(ExcelField(ShipTotalCol))
                     ShipVoyageNo(TotShipSub) = ExcelField(ShipVoyageNoCol)
                     ShipValueIn(TotShipSub) = ExcelField(ShipValueInCol)
                     ShipValueInEuros(TotShipSub) = ExcelField(ShipValueInEurosCol)
@@ -251,6 +257,9 @@ Partial Module CommonRoutines
                         End If
                         If UCase(ExcelField(Col)) = "STAFF NAME" Then
                             ShipStaffNameCol = Col
+                        End If
+                        If UCase(ExcelField(Col)) = "TOTAL" Then
+                            ShipTotalCol = Col
                         End If
                         If UCase(ExcelField(Col)) = "SUPPLIER" Then
                             ShipSupplierCol = Col

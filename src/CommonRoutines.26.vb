@@ -24,7 +24,7 @@ Partial Module CommonRoutines
                 End If
                 BaseCurrency = ECurrency.NZD
             End If
-            If UserCountry = "AUS" Then
+            If UserCountry = "AUS" Or UserCountry = "AU" Then
                 If sCrtForeignCode = "AUD" Then
                     CurrencyIsLocal = True
                     XExchRate = 1
@@ -71,7 +71,7 @@ Partial Module CommonRoutines
                 End If
                 RequestedCurrency = ECurrency.NZD
             End If
-            If UserCountry = "AUS" Then
+            If UserCountry = "AUS" Or UserCountry = "AU" Then
                 If sCrtForeignCode = "AUD" Then
                     CurrencyIsLocal = True
                     XExchRate = 1
@@ -113,8 +113,9 @@ Partial Module CommonRoutines
             Exit Function
         End If
         ' The query sends the enum member names, and the lookup below must use the same name to
-        ' find the rate.
-        Dim endpointUri As String = "https://api.exchangeratesapi.io/latest?base=" & _
+        ' find the rate. The settings key ExchangeRateAddress, when set, replaces the service's
+        ' address.
+        Dim endpointUri As String = If(ExchangeRateAddress <> "", ExchangeRateAddress, "https://api.exchangeratesapi.io/latest") & "?base=" & _
             BaseCurrency.ToString & "&symbols=" & RequestedCurrency.ToString
         Dim request As WebRequest = WebRequest.Create(endpointUri)
         ' GetResponse is outside the Try, so network errors reach the caller instead of the

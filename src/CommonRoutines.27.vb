@@ -147,6 +147,8 @@ Partial Module CommonRoutines
     Friend Sub PutReportRow(ByVal sStyle As String, ByVal ParamArray Values() As Object)
         For Col As Integer = 1 To Values.Length
             If TypeOf Values(Col - 1) Is Decimal Then XLWS.Cells(XLRow, Col).NumberFormat = "#,##0.00"
+            ' The leading apostrophe keeps texts such as numbers and dates as they are.
+            If TypeOf Values(Col - 1) Is String AndAlso Values(Col - 1) <> "" Then Values(Col - 1) = "'" & Values(Col - 1)
             XLWS.Cells(XLRow, Col).Value = Values(Col - 1)
         Next
         If sStyle <> "" Then XLWS.Range(XLWS.Cells(XLRow, "A"), XLWS.Cells(XLRow, sRightCol)).Font.Bold = True

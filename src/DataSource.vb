@@ -96,7 +96,12 @@ Public Class DataSource
         ' What was read from another file is read again from this one.
         TaxCodesRead = False
         FullItemsHaveBeenRead = False
+        InventoryItemsHaveBeenRead = False
         FullItemsRead = False
+        CustomersHaveBeenReadByID = False
+        SuppliersHaveBeenReadByID = False
+        LocationsHaveBeenRead = False
+        StockByLocationHaveBeenRead = False
         CustomListsCustomerLoaded = False
         CustomListsSupplierLoaded = False
         CustomListsItemLoaded = False

@@ -33,9 +33,8 @@ Public Class FilterITSC
         If FilterByCustGroup <> 0 Then OptFilterCustGroup.Checked = True
         If ReportByCustGroup <> 0 Then OptReportCustGroup.Checked = True
 
-        ' The group combos list the names of the customer and item custom lists.
-        sListType = "CI"
-        GetCustomLists(AllEntries, sListType, TotListSub, MaxListSub)
+        ' The group combos list the names of the customer and item custom lists, taken from the
+        ' list table the cards were read against; rebuilding it here would leave their IDs stale.
         FillListNames(CmbCustList, "C", GroupDefinitionCustomer)
         FillListNames(CmbItemList, "I", GroupDefinitionItem)
         ChkIdentifiers.Checked = (SelectIdentifiers <> 0)

@@ -34,9 +34,8 @@ Public Class FilterITSM
         If ReportByItemGroup <> 0 Then OptReportItemGroup.Checked = True
         If ReportByCustGroup <> 0 Then OptReportCustGroup.Checked = True
 
-        ' The group combos list the names of the item and customer custom lists.
-        sListType = "CI"
-        GetCustomLists(AllEntries, sListType, TotListSub, MaxListSub)
+        ' The group combos list the names of the item and customer custom lists, taken from the
+        ' list table the cards were read against; rebuilding it here would leave their IDs stale.
         FillListNames(CmbItemList, "I", GroupDefinitionItem)
         FillListNames(CmbCustList, "C", GroupDefinitionCustomer)
         ChkIdentifiers.Checked = (SelectIdentifiers <> 0)

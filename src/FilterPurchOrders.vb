@@ -63,7 +63,7 @@ Public Class FilterPurchOrders
         Dim N As Integer
 
         Me.Text = "Confirm the Purchase Order"
-        sTxt = TotOrderSub & " order lines were read from " & SupplOrderFile & "." & vbCrLf
+        sTxt = TotOrderSub & " order lines were read from " & PurchImportFile & "." & vbCrLf
         If ItemsNotFound = 0 Then
             sTxt = sTxt & "Every line matches an Inventory Item."
         Else
@@ -131,13 +131,11 @@ Public Class FilterPurchOrders
             Return False
         End If
 
-        ' The module opens SupplOrderPath & SupplOrderFile, so the path keeps its last separator.
+        ' The module opens PurchImportPath & PurchImportFile (the settings keep them), so the path
+        ' keeps its last separator.
         SlashPos = Math.Max(InStrRev(sFile, "\"), InStrRev(sFile, "/"))
-        SupplOrderPath = Strings.Left(sFile, SlashPos)
-        SupplOrderFile = Mid(sFile, SlashPos + 1)
-        ' The same workbook is kept in the settings under its settings names.
-        PurchImportPath = SupplOrderPath
-        PurchImportFile = SupplOrderFile
+        PurchImportPath = Strings.Left(sFile, SlashPos)
+        PurchImportFile = Mid(sFile, SlashPos + 1)
 
         SelectedCardSub = CType(CmbSupplier.SelectedItem, CLstItem).ItemID
         ' ISO dates convert to the order's Date the same way in every culture.

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Dates and options for the active re-order report. ReOrder_Active_Module has already set
-''' sFromDate and sToDate (the last 12 whole months, dd/MM/yyyy) before it shows this form; the
-''' chosen dates replace them, and UseSales, UseBuiltItems and IncludeAllItems are set on OK.
+''' sFromDate and sToDate (the last 12 whole months) before it shows this form; the chosen dates
+''' replace them, and UseSales, UseBuiltItems and IncludeAllItems are set on OK.
 ''' </summary>
 Public Class FilterReOrderSingle
 
@@ -11,8 +11,8 @@ Public Class FilterReOrderSingle
         If Not Me.Visible Then Exit Sub
         ' Defaults to the 12 whole months before this one, as SetStartDates does.
         FirstOfMonth = DateSerial(Today.Year, Today.Month, 1)
-        DtpFrom.Value = ParseDMY(sFromDate, FirstOfMonth.AddYears(-1))
-        DtpTo.Value = ParseDMY(sToDate, FirstOfMonth.AddDays(-1))
+        DtpFrom.Value = ReadDate(sFromDate, FirstOfMonth.AddYears(-1))
+        DtpTo.Value = ReadDate(sToDate, FirstOfMonth.AddDays(-1))
 
         ' With neither source chosen before, sales are used.
         ChkSales.Checked = (UseSales <> 0 Or UseBuiltItems = 0)
@@ -21,18 +21,13 @@ Public Class FilterReOrderSingle
     End Sub
 
     ''' <summary>
-    ''' Reads a dd/MM/yyyy date by position, as the report module does; anything else gives the
-    ''' default.
+    ''' Reads a date held as text in the program's date order (DateRangeMth.ReadDateText); anything
+    ''' else gives the default.
     ''' </summary>
-    Private Function ParseDMY(ByVal sDate As String, ByVal DefaultDate As Date) As Date
-        Dim DD, MM, YY As Integer
-        If sDate Is Nothing OrElse Len(sDate) < 10 Then Return DefaultDate
-        DD = Val(Mid(sDate, 1, 2))
-        MM = Val(Mid(sDate, 4, 2))
-        YY = Val(Mid(sDate, 7, 4))
-        If DD < 1 Or DD > 31 Or MM < 1 Or MM > 12 Or YY < 1900 Then Return DefaultDate
-        If DD > Date.DaysInMonth(YY, MM) Then Return DefaultDate
-        Return New Date(YY, MM, DD)
+    Private Function ReadDate(ByVal sDate As String, ByVal DefaultDate As Date) As Date
+        Dim D As Date
+        If sDate IsNot Nothing AndAlso DateRangeMth.ReadDateText(sDate, D) Then Return D
+        Return DefaultDate
     End Function
 
     Private Sub CmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOK.Click
@@ -41,9 +36,9 @@ Public Class FilterReOrderSingle
             Exit Sub
         End If
 
-        ' The module reads these dates by character position as dd/MM/yyyy.
-        sFromDate = DtpFrom.Value.ToString("dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture)
-        sToDate = DtpTo.Value.ToString("dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture)
+        ' Written in the program's date order (WinDateFormat), as the date dialogs write them.
+        sFromDate = DateRangeMth.DateText(DtpFrom.Value.Date)
+        sToDate = DateRangeMth.DateText(DtpTo.Value.Date)
         FromDateX = sFromDate
         ToDateX = sToDate
         SetDatesForODBC(sFromDate, sToDate, sODBCStartDate, sAPIFromDate, sAPIToDate, sFromYMD, sToYMD, sStartFY, sEndFY, sStartYMD, sEndYMD, ReportDate)

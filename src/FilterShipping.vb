@@ -16,7 +16,7 @@ Public Class FilterShipping
 		ChkIncludeItems.Checked = True
 		
 		SrtShip.Checked = True
-		If SortbyItem Then SrtDate.Checked = True
+		If SortbyDate Then SrtDate.Checked = True
 		
 	End Sub
 	

@@ -65,6 +65,7 @@ Friend Class FilterTickBoxes
                 If CurrentArray = "INVTFR" Then AllCommonStuff.AryTBItemSelected(TBItemSub) = -1
                 If CurrentArray = "ITSCIT-TB" Then AllCommonStuff.AryTBItemSelected(TBItemSub) = -1
                 If CurrentArray = "ITSCIT-SC" Then AllCommonStuff.ArySCItemSelected(TBItemSub) = -1
+                If CurrentArray = "ITSCIT-SHIP" Then AllCommonStuff.AryShipCustSelected(TBItemSub) = -1
                 If CurrentArray = "ITSITM" Then AllCommonStuff.AryTBItemSelected(TBItemSub) = -1
                 If CurrentArray = "ITSVOL" Then AllCommonStuff.AryTBItemSelected(TBItemSub) = -1
                 If CurrentArray = "LCSTSPL" Then AllCommonStuff.AryTBItemSelected(TBItemSub) = -1

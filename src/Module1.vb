@@ -339,9 +339,9 @@ Module Module1
                             ' order with lines of 100 and 50 adds 150 to its shipment, and an
                             ' order number listed twice under one shipment is added twice.
                             ShipTotal(LastShipSub) += PurchAmt(Purchsub)        'Aggregate the order amount
-                            ' The type is stored on the ORDER or BILL row itself, and the type of
+                            ' The type is kept on the shipment, as the total is, and the type of
                             ' the last matching line wins.
-                            ShipFileBillType(ShipSub) = PurchType(Purchsub)
+                            ShipFileBillType(LastShipSub) = PurchType(Purchsub)
                         End If
                     Next
                 End If

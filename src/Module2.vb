@@ -46,6 +46,8 @@ Module Module2
         PrtCancelled = 0
         PageNbr = 0
         SomethingPrinted = 0
+        TotSales = 0
+        TotQtySold = 0
         '/// get period for sales calcs
         If Not DatefromKeys Then
             '/// select from and to dates Via calendar
@@ -487,6 +489,7 @@ Module Module2
             ' This recovers the item subscript from the last 5 characters of the key. For example,
             ' "42   " gives 42. Subscripts above 99999 would not fit in the key.
             ItemSub = Val(Microsoft.VisualBasic.Right(SortArray(SortSub), 5))
+            SelectedSupplier = ""
             Try
                 sCrtUID = ItemSupplierUID(ItemSub)
                 SupplSub = BinarySearch((ArySupplUID), sCrtUID, TotSupplSub)

@@ -55,6 +55,8 @@ Public Sub ShippingItems(ByRef RptNo As String)
     If ExitOkay = False Then
         Exit Sub
     End If
+    ' As in ShippingRecords, the workbook chosen above is read as one shipping record file.
+    UseOneShipRecord = True
 
     IncludeItemsOnOrder = True
 
@@ -483,7 +485,7 @@ Again1:
                     ' The leading apostrophe makes Excel store the value as text. Order numbers
                     ' and dates then stay as written instead of being converted to numbers or
                     ' dates.
-                    XLWS.Cells(XLRow, ShipNoCol).Value = "Shipment No" & PurchShipNo(Purchsub)
+                    XLWS.Cells(XLRow, ShipNoCol).Value = "Shipment No " & PurchShipNo(Purchsub)
                     XLWS.Cells(XLRow, CompanyCol).Value = "'" & PurchCompany(Purchsub)
                     XLWS.Cells(XLRow, ConsignmentNoCol).Value = "'" & PurchConsignNo(Purchsub)
                     XLWS.Cells(XLRow, OrderNoCol).Value = "'" & PurchRef(Purchsub)

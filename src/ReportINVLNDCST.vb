@@ -302,6 +302,8 @@ Report_INVLNDCST_060:
         Next I
         '   select the Broker
         Do
+            ' Cleared on each pass, so a refused pick leaves no tick behind.
+            ReDim AryTBItemSelected(TotSupplSub)
             FilterTickBoxes.Showing = True
             FilterTickBoxes.FilterTickBoxes_Load(Nothing, New EventArgs)
             FilterTickBoxes.ShowDialog()

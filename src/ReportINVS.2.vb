@@ -667,12 +667,12 @@ Partial Module ReportINVS
         If SortBySupplier Or SortByGroup Then
             ItemCodeCol = "B"
             ItemNameCol = "C"
-            NextCol = 3
+            NextCol = 4
 
         Else
             ItemCodeCol = "A"
             ItemNameCol = "B"
-            NextCol = 2
+            NextCol = 3
 
         End If
 

@@ -135,7 +135,8 @@ Partial Module ReportITP
     ''' Writes one total line at XLRow: the label in sLabelCol and the figures in the columns the
     ''' detail lines use, formatted the same way, in bold. A rule is drawn under the lines above
     ''' unless NoUnderline is set, and a double rule under the total when DoubleLine is set.
-    ''' DoubleLine, NoUnderline and sSummaryType apply to this line only and are cleared.
+    ''' DoubleLine, NoUnderline, sSummaryType and the currency sCrtCurr apply to this line only and
+    ''' are cleared.
     ''' </summary>
     Private Sub ITP_PrintTotalLine(ByVal sLabel As String, ByVal sLabelCol As String, ByVal TSales As Decimal, ByVal TCost As Decimal,
                                    ByVal TProfit As Decimal, ByVal TUnits As Double, ByVal TGST As Decimal)
@@ -144,6 +145,8 @@ Partial Module ReportITP
         Dim PcV As Decimal, AmtX As Double, NbrPds As Integer
 
         If sLabelCol = "" Then sLabelCol = "A"
+        ' Amounts converted to local currency carry no currency code.
+        If ConvertToLocal Then sCrtCurr = ""
         ' The figures start at the sales column, or at the quantity or price column when the cost
         ' columns are left out.
         sFirstCol = SalesCol
@@ -254,6 +257,7 @@ Partial Module ReportITP
         DoubleLine = 0
         NoUnderline = 0
         sSummaryType = ""
+        sCrtCurr = ""
     End Sub
 
     Private Sub ITP_SetTotalCell(ByVal sCol As String, ByVal sValue As String)

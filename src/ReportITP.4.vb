@@ -17,7 +17,7 @@ Imports MYOB.AccountRight.SDK.Services.GeneralLedger
 
 Partial Module ReportITP
 
-    Public Sub ITP_GetSalesInvoices(ByRef SelectByIdent As Short, ByRef InvoiceTotalsOnly As Short, ByRef ItemTotalsOnly As Short, ByRef XCustListNbr As Short, ByRef MergeCustomers As Short, ByRef TotShipSub As Short)
+    Public Sub ITP_GetSalesInvoices(ByRef SelectByIdent As Short, ByRef InvoiceTotalsOnly As Short, ByRef ItemTotalsOnly As Short, ByRef XCustListNbr As Short, ByRef MergeCustomers As Short, ByRef TotShipSub As Integer)
 
         If RptNo = "ITSVOL" Then XItemListNbr = SelectedList
         ' The item array is set up only when MaxArySub is still 0.

@@ -13,7 +13,7 @@ Partial Module ReportITP
     ''' and passes each kept line to the invoice arrays. The InvoiceTotalsOnly and XCustListNbr
     ''' parameters hide the module fields of the same names inside this routine.
     ''' </summary>
-    Public Sub ITP_GetSalesOrders(ByRef SelectByIdent As Short, ByRef InvoiceTotalsOnly As Short, ByRef ItemTotalsOnly As Short, ByRef XCustListNbr As Short, ByRef MergeCustomers As Short, ByRef TotShipSub As Short)
+    Public Sub ITP_GetSalesOrders(ByRef SelectByIdent As Short, ByRef InvoiceTotalsOnly As Short, ByRef ItemTotalsOnly As Short, ByRef XCustListNbr As Short, ByRef MergeCustomers As Short, ByRef TotShipSub As Integer)
         Dim iX As MYOB.AccountRight.SDK.Contracts.Version2.Sale.ItemOrder
         Dim iCol As Collection
         Dim iXPg As PagedCollection(Of MYOB.AccountRight.SDK.Contracts.Version2.Sale.ItemOrder)
@@ -287,6 +287,8 @@ Partial Module ReportITP
                             ' GST is taken after both amounts are rounded, so exclusive plus GST
                             ' always equals inclusive to 2 decimals.
                             XGST = TrnInclAmt - TrnExclAmt
+                            ' An order line carries no cost of sales of its own.
+                            XCOS = 0
                             sX = sXItemCode
                             Dt_UpdateInvceArrays(sInvoiceType, sCrtStatus, sSaleUID, XExchRate, CustSub, sXDate, sXInvNo, sXPONbr,
                                                 sXPrmDate, sXComment, sXMemo, sXSalesPerson, XBalance, sXDescr, XSales, XQty, XCOS,

@@ -75,7 +75,7 @@ Partial Module ReportITP
         GotAllSales = False
         IncludeCardDetails = 0
 
-        InclDate = 0 : InclInvNo = 0 : InvoiceTotalsOnly = 0
+        InclDate = 0 : InclInvNo = 0 : InvoiceTotalsOnly = 0 : DeductionFormat = 0 : UseSelectionArray = 0
         LastCustSub = 0
         MixedGTCurrencies = 0 : NeedHdg = 0 : SalesFound = 0
         SelectIdentifiers = 0 : ShipCustNotFound = 0 : TotalInvoices = 0 : TotInvNbrSub = 0
@@ -576,7 +576,6 @@ Partial Module ReportITP
                 'FilterTickBoxes was intended to be used in re-work of All ITP reports and was used in new ITSCIT Report
                 FilterTickBoxes.Text = "Customers"
                 FilterTickBoxes.LblHeading.Text = "Select your Customers"
-                FilterTickBoxes.CurrentArray = "ITSCIT-SC"
                 FilterTickBoxes.CanPreSelect = -1 : FilterTickBoxes.Showing = -1
 
                 FilterTickBoxes.FilterTickBoxes_Load(Nothing, New System.EventArgs())
@@ -1155,9 +1154,9 @@ Partial Module ReportITP
                             End If
                             Mid(SortArray(SortSub), 5 + GroupNameLen + GroupNameLen + 1, FullCustNameLen) = ""
                             If InclDate Or InclInvNo Then
-                                Mid(SortArray(SortSub), 5 + GroupNameLen + GroupNameLen + FullCustNameLen + 1, FullCustCodeLen) = sXDate
+                                Mid(SortArray(SortSub), 5 + GroupNameLen + GroupNameLen + FullCustNameLen + 1, FullItemCodeLen) = sXDate
                             Else
-                                Mid(SortArray(SortSub), 5 + GroupNameLen + GroupNameLen + FullCustNameLen + 1, FullCustCodeLen) = sCrtItemCode
+                                Mid(SortArray(SortSub), 5 + GroupNameLen + GroupNameLen + FullCustNameLen + 1, FullItemCodeLen) = sCrtItemCode
                             End If
                             ARGN2 = SortLen - 4 : Mid(SortArray(SortSub), ARGN2, 5) = sXSub
 

@@ -230,14 +230,12 @@ Module ReportITSVOL
             sMajor = RTrim(Left(SortArray(SortSub), 30))
 
             ' A change of customer or group closes the last one's totals and heads the next.
-            If (SortbyCustomer Or SortByGroup) And sMajor <> sLastMajor Then
+            If (SortbyCustomer Or SortByGroup) And Not OneLine And sMajor <> sLastMajor Then
                 If sLastMajor IsNot Nothing Then WriteTotals("Totals for " & sLastMajor, GroupTot, QtyCol, VolCol, SalesCol, CostCol, MarginCol, PercentCol, AverageCol)
-                If Not OneLine Then
-                    XLWS.Cells(XLRow, "A").Value = sMajor
-                    XLWS.Cells(XLRow, "A").Font.Bold = True
-                    XLRow = XLRow + 1
-                    TotLines = TotLines + 1
-                End If
+                XLWS.Cells(XLRow, "A").Value = sMajor
+                XLWS.Cells(XLRow, "A").Font.Bold = True
+                XLRow = XLRow + 1
+                TotLines = TotLines + 1
                 sLastMajor = sMajor
                 ReDim GroupTot(3)
             End If

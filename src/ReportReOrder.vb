@@ -177,8 +177,9 @@ Module ReportReOrder
         Next
 
         '=========================================================================
-        If ShippingFile = "" Then
-            ' FilterFileTerms is shown only when no ShippingFile has been set yet.
+        If IncludeShippingRecords And ShippingFile = "" Then
+            ' FilterFileTerms is shown only when shipping records are wanted and no ShippingFile
+            ' has been set yet.
             FilterFileTerms.ShowDialog()
             If ExitOkay = False Then Exit Sub
         End If
@@ -408,7 +409,7 @@ Module ReportReOrder
             ' YTD figures sum only purchase records for this item from the item's own supplier.
             ' ForeignCode ends up holding the currency of the last such record.
             For Purchsub = 1 To TotPurchSub
-                If PurchType(Purchsub) = "B" Then
+                If PurchType(Purchsub) = "BILL" Then
                     If PurchCardSub(Purchsub) = SupplSub And PurchItemSub(Purchsub) = ItemSub Then
                         YTDTotalQty += PurchQty(Purchsub)
                         YTDTotalCost += PurchAmt(Purchsub)

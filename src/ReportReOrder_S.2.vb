@@ -123,6 +123,8 @@ Partial Module ReportReOrder_S
             ' This repeats until exactly one supplier is ticked; cancelling ends the report
             ' through MainWrapup.
             Do
+                ' Cleared on each pass, so a refused pick leaves no tick behind.
+                ReDim AryTBSupplierSelected(TotSupplSub)
                 FilterTickBoxes.TotTBSub = TickBoxEntries
                 FilterTickBoxes.CurrentArray = "REORDER-SP"
                 FilterTickBoxes.Text = "Suppliers"
@@ -195,7 +197,7 @@ Partial Module ReportReOrder_S
 
         ' DateSetFlag is set just before each reader, so these reads must keep their order.
         DateSetFlag = "ORDERS"
-
+        ReportReOrder.SetDateRange()
         ReadSalesOrders() 'which will then set this array
         If EscapeKeyPressed = True Then Exit Sub
 
@@ -304,9 +306,6 @@ Partial Module ReportReOrder_S
                 End If
             End If
 
-            ' Unless IncludeAllItems is set, an ItemFinalQty below 1 drops the item.
-            If ItemFinalQty(ItemSub) < 1 And IncludeAllItems = 0 Then Continue For 'leaving below the qty specified means this item is not processed at all
-
             sCrtSupplUID = ItemSupplierUID(ItemSub)
             SupplSub = BinarySearch(ArySupplUID, sCrtSupplUID, TotSupplSub)
 
@@ -351,6 +350,8 @@ Partial Module ReportReOrder_S
             If ItemOkay Then
                 SetupAlgorithmValues(ItemSub)
                 ComputeAlgorithmQty(ItemSub)
+                ' Unless IncludeAllItems is set, an ItemFinalQty below 1 drops the item.
+                If ItemFinalQty(ItemSub) < 1 And IncludeAllItems = 0 Then Continue For 'leaving below the qty specified means this item is not processed at all
                 If ShowItem Then
 
                     FilterTickBoxes.LstGroup.Items.Add(New CLstItem(ItemCode(ItemSub) & "   " & ItemName(ItemSub), ItemSub))
@@ -629,7 +630,7 @@ Partial Module ReportReOrder_S
                 sRW = CStr(XLRow)
                 XLWS.Range("D" & CStr(XLRow), "N" & CStr(XLRow)).HorizontalAlignment = Constants.xlCenter
 
-                XLWS.Range("A" & CStr(XLRow)).Interior.Color = System.Drawing.Color.Aqua
+                XLWS.Range("A" & CStr(XLRow)).Interior.Color = System.Drawing.ColorTranslator.ToOle(System.Drawing.Color.Aqua)
                 ' The leading apostrophe makes Excel store the code as text, so a code such as
                 ' 00123 keeps its zeros.
                 XLWS.Cells(XLRow, "A").Value = "'" & sXItemCode
@@ -652,7 +653,7 @@ Partial Module ReportReOrder_S
                 ' K holds the target days of cover. It feeds column N of every location row and is
                 ' one of the few cells left unlocked.
                 XLWS.Cells(XLRow, "K").Value = ItemField2(ItemSub)
-                XLWS.Range("K" & CStr(XLRow), "K" & CStr(XLRow)).Interior.Color = System.Drawing.Color.LightGreen
+                XLWS.Range("K" & CStr(XLRow), "K" & CStr(XLRow)).Interior.Color = System.Drawing.ColorTranslator.ToOle(System.Drawing.Color.LightGreen)
 
                 ' Target months of cover is the days entered in K divided by the 30 in column L
                 ' three rows down, which is the second warehouse heading row. 90 days gives 3; the
@@ -786,7 +787,7 @@ Partial Module ReportReOrder_S
                     ' K of the details row (divided by 30), less stock. Example: 60 × 90 / 30 - 20
                     ' = 160. The result is negative when stock already exceeds the target.
                     XLWS.Cells(XLRow, "N").Value = "=ROUND((G" & CStr(sRW) & "*K$" & CStr(ItemDetailsRow) & "/L" & CStr(sRV) & ")-F" & CStr(sRW) & ",2)" 'final total
-                    XLWS.Range("G" & CStr(XLRow)).Interior.Color = System.Drawing.Color.LightGreen
+                    XLWS.Range("G" & CStr(XLRow)).Interior.Color = System.Drawing.ColorTranslator.ToOle(System.Drawing.Color.LightGreen)
                     LastRow = CShort(XLRow)
                     XLRow = CInt(XLRow + 1)
                 Next LocnSub
@@ -797,14 +798,14 @@ Partial Module ReportReOrder_S
                 XLWS.Range("B" & CStr(XLRow), "N" & CStr(XLRow)).HorizontalAlignment = Constants.xlCenter
                 sRW = CStr(XLRow)
 
-                XLWS.Cells(XLRow, "B").Value = "=SUM(B" & CStr(FirstRow) & ":B" & CStr(LastRow)
-                XLWS.Cells(XLRow, "C").Value = "=SUM(C" & CStr(FirstRow) & ":C" & CStr(LastRow)
-                XLWS.Cells(XLRow, "D").Value = "=SUM(D" & CStr(FirstRow) & ":D" & CStr(LastRow)
-                XLWS.Cells(XLRow, "E").Value = "=SUM(E" & CStr(FirstRow) & ":E" & CStr(LastRow)
+                XLWS.Cells(XLRow, "B").Value = "=SUM(B" & CStr(FirstRow) & ":B" & CStr(LastRow) & ")"
+                XLWS.Cells(XLRow, "C").Value = "=SUM(C" & CStr(FirstRow) & ":C" & CStr(LastRow) & ")"
+                XLWS.Cells(XLRow, "D").Value = "=SUM(D" & CStr(FirstRow) & ":D" & CStr(LastRow) & ")"
+                XLWS.Cells(XLRow, "E").Value = "=SUM(E" & CStr(FirstRow) & ":E" & CStr(LastRow) & ")"
                 XLWS.Cells(XLRow, "F").Value = "=ROUND(SUM(F" & CStr(FirstRow) & ":F" & CStr(LastRow) & "),2)"
-                XLWS.Cells(XLRow, "G").Value = "=SUM(G" & CStr(FirstRow) & ":G" & CStr(LastRow)
-                XLWS.Cells(XLRow, "H").Value = "=SUM(H" & CStr(FirstRow) & ":H" & CStr(LastRow)
-                XLWS.Cells(XLRow, "I").Value = "=SUM(I" & CStr(FirstRow) & ":I" & CStr(LastRow)
+                XLWS.Cells(XLRow, "G").Value = "=SUM(G" & CStr(FirstRow) & ":G" & CStr(LastRow) & ")"
+                XLWS.Cells(XLRow, "H").Value = "=SUM(H" & CStr(FirstRow) & ":H" & CStr(LastRow) & ")"
+                XLWS.Cells(XLRow, "I").Value = "=SUM(I" & CStr(FirstRow) & ":I" & CStr(LastRow) & ")"
                 XLWS.Cells(XLRow, "J").Value = "=ROUND(SUM(J" & CStr(FirstRow) & ":J" & CStr(LastRow) & "),3)"
                 XLWS.Cells(XLRow, "K").Value = "=ROUND(IF(J" & CStr(sRW) & ">0,F" & CStr(sRW) & "/J" & CStr(sRW) & ",0),2)" 'months
                 XLWS.Cells(XLRow, "L").Value = ""
@@ -1001,7 +1002,7 @@ Partial Module ReportReOrder_S
                     ' carton quantity of 0 shows #DIV/0!.
                     XLWS.Cells(CartTotalRow, sLocnCol).Value = "=ROUND(" & sLocnCol & sX1 & "/" & sLocnCol & sX2 & ",2)"
                     XLWS.Cells(CartVaryRow, sLocnCol).Value = "0"
-                    XLWS.Cells(CartVaryRow, sLocnCol).Interior.Color = System.Drawing.Color.LightGreen
+                    XLWS.Cells(CartVaryRow, sLocnCol).Interior.Color = System.Drawing.ColorTranslator.ToOle(System.Drawing.Color.LightGreen)
 
                     XLWS.Cells(CartFinalRow, sLocnCol).Font.Bold = True
                     sX1 = CStr(CartTotalRow)
@@ -1042,7 +1043,7 @@ Partial Module ReportReOrder_S
 
                 XLWS.Cells(XLRow, sVertTotCol).Font.Bold = True
                 XLWS.Cells(XLRow, sVertTotCol).Value = "=" & sFullTotalCol & CStr(CartFinalRow)
-                XLWS.Cells(XLRow, sVertTotCol).Interior.Color = System.Drawing.Color.Aqua
+                XLWS.Cells(XLRow, sVertTotCol).Interior.Color = System.Drawing.ColorTranslator.ToOle(System.Drawing.Color.Aqua)
 
                 XLRow = CInt(XLRow + 1)
 
@@ -1229,7 +1230,7 @@ Partial Module ReportReOrder_S
 
                 For LocnSub = 1 To TotLocnSub
                     'so the colour can be changed by VBA code
-                    XLWS.Cells(CartVaryRow, Mid(sReOrderCols, 1 + LocnSub, 1)).Interior.Color = System.Drawing.Color.LightGreen
+                    XLWS.Cells(CartVaryRow, Mid(sReOrderCols, 1 + LocnSub, 1)).Interior.Color = System.Drawing.ColorTranslator.ToOle(System.Drawing.Color.LightGreen)
 
                     XLWS.Cells(CartVaryRow, Mid(sReOrderCols, 1 + LocnSub, 1)).locked = False
                 Next LocnSub

@@ -61,6 +61,7 @@ Module SaleByCustSPModule
         GTBudgetMthVal = 0
         GTBudgetMthGP = 0
         GTSalesYtd = 0
+        GTCosYtd = 0
         GTSalesYtdGP = 0
         GTBudgetYtdVal = 0
         GTBudgetYtdGP = 0
@@ -289,7 +290,7 @@ Module SaleByCustSPModule
                 LscpLines = 39
             End If
         End If
-        RptLines = PTLines
+        RptLines = PtrtLines
 
         PrnOrient = 2 ' force landscape
 
@@ -446,6 +447,7 @@ Module SaleByCustSPModule
                 Next
 
                 ' read the 3 Custom lists and get the Names
+                sList1Text = "" : sList2Text = "" : sList3Text = ""
                 N = DT_CustList1ID(CustSub)
 
                 For I = 1 To TotListSub

@@ -21,6 +21,8 @@ Public Class ToolCurrencyRate
         If UserCountry = "AU" Or UserCountry = "AUS" Then LocalCode = "AUD"
         LblLocal.Text = "Local currency: " & LocalCode
 
+        ' The company file's currencies give GetCurrencyValues the currency names.
+        If TotCurrencySub = 0 Then ReadCurrencies()
         CmbCurrency.Items.Clear()
         For Each sCode In CurrencyCodes
             If sCode <> LocalCode Then CmbCurrency.Items.Add(sCode)

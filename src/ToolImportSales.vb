@@ -81,7 +81,6 @@ Module ToolImportSales
         End If
         GetLocations(TotLocnSub, MaxLocnSub)
         If TotLocnSub > 1 Then
-            ReDim AryTBItemSelected(TotLocnSub)
             FilterTickBoxes.LstGroup.Items.Clear()
             TickBoxEntries = 0
             For LocnSub = 1 To TotLocnSub
@@ -92,6 +91,8 @@ Module ToolImportSales
                 TickBoxEntries += 1
             Next
 show_locn:
+            ' Each showing starts from no marks, so a refused choice does not linger.
+            ReDim AryTBItemSelected(TotLocnSub)
             FilterTickBoxes.TotTBSub = TickBoxEntries
             FilterTickBoxes.CurrentArray = "PICKLOCN"
             FilterTickBoxes.Text = "Locations"
@@ -114,7 +115,6 @@ show_locn:
                 GoTo show_locn
             End If
         End If
-        ' With more than one box ticked, the last ticked location would win.
         For LocnSub = 1 To TotLocnSub
             If AryTBItemSelected(LocnSub) Then
                 ActiveLocnSub = LocnSub
@@ -173,7 +173,6 @@ datex:
         Loop Until Okay = True
 
         'Select the Adjustment Account 
-        ReDim AryTBItemSelected(TotAcSub)
         FilterTickBoxes.LstGroup.Items.Clear()
         TickBoxEntries = 0
         For AcSub = 1 To TotAcSub
@@ -186,6 +185,7 @@ datex:
             End If
         Next
 show_acct5:
+        ReDim AryTBItemSelected(TotAcSub)
         FilterTickBoxes.TotTBSub = TickBoxEntries
         FilterTickBoxes.CurrentArray = "IMPSALE"
         FilterTickBoxes.Text = "Accounts"
@@ -306,6 +306,8 @@ show_acct5:
             If TotV = 0 Then
             Else
                 SLDate = sXYear
+                ' The header takes the comment, so it is set before the header is built.
+                SLComment = "Inserted Prior Sale"
                 ' The date prompt only accepts a month equal to SingleMonthNbr, so MM here indexes
                 ' the same month summed above.
                 MM = Val(Mid(sXYear, 4, 2))
@@ -380,7 +382,6 @@ show_acct5:
                         SLPrice = CStr(XPrice)
                         SLTotal = CStr(XTotalAmount)
                         SLLocation = sCrtLocationIdent
-                        SLComment = "Inserted Prior Sale"
 
                         sTaxCode = "N-T"
                         ' The last matching "N-T" entry wins. With no match, XTaxCodeGUID keeps
@@ -508,6 +509,8 @@ show_acct5:
         APIAccountLink.DisplayID = sCrtAcCode
         APIAccountLink.UID = XCrtAcGuid
         APIAdjustmentLine.Account = APIAccountLink
+        ' The location link is built with the header.
+        APIAdjustmentLine.Location = APILocationLink
         APIAdjustmentLine.Memo = ""
         ' Only nonzero quantities become lines.
         If TotV <> 0 Then
@@ -601,6 +604,11 @@ show_acct5:
                 ExcelField(ColNbr) = XLWS.Cells(RowNbr, ColNbr).Value
                 ExcelField(ColNbr) = RTrim(ExcelField(ColNbr))
             Next
+            ' A "LAST ROW" marker in the item column ends reading before the sheet's last used
+            ' row; it is not read as an item.
+            If UCase(LTrim(ExcelField(ItemNbrFld))) = "LAST ROW" Then
+                Exit For
+            End If
             If SheetStarted <> 0 Then
                 ' Rows with a blank item column are ignored.
                 If LTrim(ExcelField(ItemNbrFld)) <> "" Then
@@ -699,11 +707,6 @@ show_acct5:
                         N = MsgBox(sX, vbInformation, "Debug")
                     End If
                 End If
-            End If
-            ' A "LAST ROW" marker in the item column ends reading before the sheet's last used
-            ' row.
-            If UCase(LTrim(ExcelField(ItemNbrFld))) = "LAST ROW" Then
-                Exit For
             End If
             RecCount += 1
             Progress.PBar.Value = RecCount

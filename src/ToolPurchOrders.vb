@@ -76,6 +76,7 @@ Module ToolPurchOrders
         SomethingPrinted = 0
         sLastStatus = ""
         sLastSupplName = ""
+        LinesBuilt = 0
 
         If Not ComingFromCSL Then
             StepFlag = 1
@@ -345,7 +346,7 @@ Module ToolPurchOrders
             PO_Date = sOrderDate
             PO_Number = sOrderPONbr
             PO_SupplInvNbr = sSupplOrdNbr
-            sOrderComment = "Created by Sidekick " & Left(Today, 10)
+            PO_Comment = sOrderComment
             GSTInclusiveSetting = False
             ' The larger count decides the GST-inclusive setting; a tie stays exclusive.
             If NbrItemsIncl > NbrItemsExcl Then
@@ -563,7 +564,7 @@ Module ToolPurchOrders
             End If
             XLWS.Cells(XLRow, "A").Value = "The Report Result is: " & sX
             XLRow = XLRow + 2
-            XLWS.Cells(XLRow, "A").Value = "Supplier Order file : " & SupplOrderFile
+            XLWS.Cells(XLRow, "A").Value = "Supplier Order file : " & PurchImportFile
             XLRow = XLRow + 1
 
             MainWrapup()
@@ -639,10 +640,10 @@ Module ToolPurchOrders
         APITaxCodeLink.UID = XTaxCodeGUID
         APIOrderLine.TaxCode = APITaxCodeLink
 
-        ' The line carries the undiscounted unit price plus the discount percentage, leaving MYOB
-        ' to apply the discount. The report shows the same undiscounted price beside a discounted
-        ' total.
+        ' The line carries the undiscounted unit price, the discount percentage and the discounted
+        ' total, as the report shows them.
         APIOrderLine.DiscountPercent = LineDiscount
+        APIOrderLine.Total = TotV
         APIOrderLineList.Add(APIOrderLine)
 
         LinesBuilt = LinesBuilt + 1
@@ -733,10 +734,10 @@ Module ToolPurchOrders
         OrderRows = 0
 
         sCrtCustName = ""
-        If My.Computer.FileSystem.FileExists(SupplOrderPath & SupplOrderFile) Then
+        If My.Computer.FileSystem.FileExists(PurchImportPath & PurchImportFile) Then
             N = 0
         Else
-            sTxt = "The Supplier Order file " & SupplOrderFile & " does not exist." & vbCrLf
+            sTxt = "The Supplier Order file " & PurchImportFile & " does not exist." & vbCrLf
             sTxt = sTxt & " " & vbCrLf
             iMsgR = MsgBox(sTxt, , "File not found")
             Exit Sub
@@ -744,10 +745,10 @@ Module ToolPurchOrders
 
         Try
             XLAPP = New Microsoft.Office.Interop.Excel.Application
-            XLWB = XLAPP.Workbooks.Open(SupplOrderPath & SupplOrderFile)
+            XLWB = XLAPP.Workbooks.Open(PurchImportPath & PurchImportFile)
             XLWS = XLWB.Worksheets(1)
         Catch ex As Exception
-            sTxt = "Sidekick is unable to open the Supplier Order file " & SupplOrderFile & vbCrLf
+            sTxt = "Sidekick is unable to open the Supplier Order file " & PurchImportFile & vbCrLf
             iMsgR = MsgBox(sTxt, , "Invalid file format")
             Exit Sub
         End Try

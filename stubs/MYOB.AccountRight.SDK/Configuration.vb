@@ -1,5 +1,5 @@
 ' Stands in for the accounting SDK (MYOB.AccountRight.SDK): the API configuration, the company file credentials and the
-' online sign-in (OAuth) types. The sign-in is a plain local stand-in: any non-empty code gives tokens.
+' online sign-in (OAuth) token types that the program keeps for an online file.
 
 Namespace MYOB.AccountRight.SDK
 
@@ -42,21 +42,5 @@ Namespace MYOB.AccountRight.SDK
     Public Interface IOAuthKeyService
         Property OAuthResponse As OAuthTokens
     End Interface
-
-    Public Class OAuthService
-        Private ReadOnly _config As ApiConfiguration
-
-        Public Sub New(ByVal config As ApiConfiguration)
-            _config = config
-        End Sub
-
-        ' Exchanges a sign-in code for tokens. Locally every non-empty code is accepted.
-        Public Function GetTokens(ByVal code As String) As OAuthTokens
-            If String.IsNullOrEmpty(code) Then Throw ApiCommunicationException.FromStatus(401, "Unauthorized")
-            Return New OAuthTokens With {.AccessToken = Guid.NewGuid().ToString("N"),
-                                         .RefreshToken = Guid.NewGuid().ToString("N"),
-                                         .ExpiresIn = 1200}
-        End Function
-    End Class
 
 End Namespace

@@ -1,6 +1,7 @@
 ' Stands in for Excel's workbooks and worksheets (Microsoft.Office.Interop.Excel). A workbook is an EPPlus package:
 ' SaveAs writes it as a real .xlsx file. There is no printer: PrintOut and PrintPreview do nothing, and
-' ExportAsFixedFormat writes the sheets' cell text as plain lines of a simple PDF file.
+' ExportAsFixedFormat writes the sheets' cell text as plain lines of a simple PDF file. Shapes.AddPicture puts a
+' picture file into the sheet's drawings, so the saved workbook holds it.
 
 Namespace Microsoft.Office.Interop.Excel
 
@@ -191,6 +192,12 @@ Namespace Microsoft.Office.Interop.Excel
             End Get
         End Property
 
+        Public ReadOnly Property Shapes As Shapes
+            Get
+                Return New Shapes(Me)
+            End Get
+        End Property
+
         Public Sub ResetAllPageBreaks()
             For Each R In BreakRows
                 WS.Row(R).PageBreak = False
@@ -280,6 +287,21 @@ Namespace Microsoft.Office.Interop.Excel
             Dim C = CType(Before, Range).Column - 1
             Sheet.WS.Column(C).PageBreak = True
             Sheet.BreakCols.Add(C)
+        End Sub
+    End Class
+
+    Public Class Shapes
+        Private ReadOnly Sheet As Worksheet
+
+        Friend Sub New(Sheet As Worksheet)
+            Me.Sheet = Sheet
+        End Sub
+
+        ' The picture is always saved in the workbook; Left, Top, Width and Height are in points (a point is 4/3 pixel).
+        Public Sub AddPicture(Filename As String, LinkToFile As Object, SaveWithDocument As Object, Left As Single, Top As Single, Width As Single, Height As Single)
+            Dim Pic = Sheet.WS.Drawings.AddPicture("Picture " & Sheet.WS.Drawings.Count + 1, New FileInfo(Filename))
+            Pic.SetPosition(CInt(Top * 4 / 3), CInt(Left * 4 / 3))
+            Pic.SetSize(CInt(Width * 4 / 3), CInt(Height * 4 / 3))
         End Sub
     End Class
 

@@ -84,6 +84,10 @@ Public Module Harness
                                 Catch ex As Exception
                                     failure = ex
                                 End Try
+                                ' Whatever the job left open (status windows, a dialog after a failure) goes with it.
+                                For Each f In Application.OpenForms.Cast(Of Form).ToList()
+                                    f.Dispose()
+                                Next
                                 timer.Dispose()
                             End Sub)
         t.SetApartmentState(ApartmentState.STA)

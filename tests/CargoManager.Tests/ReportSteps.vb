@@ -1,0 +1,62 @@
+Imports System.Globalization
+Imports System.IO
+Imports OfficeOpenXml
+
+''' <summary>
+''' Answers shared by the report tests: the month range, the output file, the tick boxes, and the
+''' workbook's rows.
+''' </summary>
+Public Module ReportSteps
+    ''' <summary>Answers DateRangeMth with the months from/to (inclusive).</summary>
+    Public Function Months(ByVal fromMonth As Integer, ByVal fromYear As Integer, ByVal toMonth As Integer, ByVal toYear As Integer) As Answer
+        Return Dialog("DateRangeMth", Sub(f)
+                                          Dim d = CType(f, DateRangeMth)
+                                          d.CmbFromMth.SelectedIndex = fromMonth - 1
+                                          d.NudFromYear.Value = fromYear
+                                          d.CmbToMth.SelectedIndex = toMonth - 1
+                                          d.NudToYear.Value = toYear
+                                          Click(f, "Exit_Renamed")
+                                      End Sub)
+    End Function
+
+    ''' <summary>Answers the save dialog with the workbook name, as the program takes it (backslash path).</summary>
+    Public Function SaveAs(ByVal name As String) As Answer
+        If File.Exists(Path.Combine(Folder, name & ".XLSX")) Then File.Delete(Path.Combine(Folder, name & ".XLSX"))
+        Return Dialog("DialogForm", Sub(f)
+                                        Global.CargoManager.My.MyProject.Forms.Main_Form.CDLSave.FileName = Folder.Replace("/", "\") & "\" & name & ".xlsx"
+                                        f.DialogResult = DialogResult.OK
+                                    End Sub)
+    End Function
+
+    ''' <summary>Answers FilterTickBoxes with every entry ticked.</summary>
+    Public Function TickAll(ByVal formName As String) As Answer
+        Return Dialog(formName, Sub(f)
+                                    Click(f, "CmdAll")
+                                    Click(f, "Exit_Renamed")
+                                End Sub)
+    End Function
+
+    ''' <summary>The rows of the saved workbook, each its cells joined by "|" (amounts as 0.00).</summary>
+    Public Function SheetRows(ByVal name As String) As List(Of String)
+        Dim rows As New List(Of String)
+        Using pkg As New ExcelPackage(New FileInfo(Path.Combine(Folder, name & ".XLSX")))
+            Dim ws = pkg.Workbook.Worksheets(1)
+            For r = 1 To ws.Dimension.End.Row
+                Dim cells As New List(Of String)
+                For c = 1 To ws.Dimension.End.Column
+                    Dim v = ws.Cells(r, c).Value
+                    cells.Add(If(TypeOf v Is Double OrElse TypeOf v Is Decimal, CDbl(v).ToString("0.00", CultureInfo.InvariantCulture), CStr(If(v, ""))))
+                Next
+                rows.Add(String.Join("|", cells).TrimEnd("|"c))
+            Next
+        End Using
+        Return rows
+    End Function
+
+    ''' <summary>The index of the row that ends with the text; fails when there is none.</summary>
+    Public Function RowAt(ByVal rows As List(Of String), ByVal ending As String) As Integer
+        Dim i = rows.FindIndex(Function(r) r.EndsWith(ending))
+        Assert.True(i >= 0, "No row ends with " & ending & ": " & String.Join(" / ", rows))
+        Return i
+    End Function
+End Module
