@@ -35,6 +35,9 @@ Partial Module CommonRoutines
         ReDim CustomListNbr(MaxListSub)
         ReDim CustomListName(MaxListSub)
         ReDim CustomListType(MaxListSub)
+        ' The list IDs are numbered afresh, so cards read before carry IDs of the old numbering and
+        ' are read again when next needed.
+        CustomersHaveBeenReadByID = False : FullItemsHaveBeenRead = False : SuppliersHaveBeenReadByID = False
 
         Dim APICustomLists As Services.Company.CustomListService = New Services.Company.CustomListService(APIConfig, Nothing, APITokens)
         Dim Lists As Contracts.Version2.PagedCollection(Of Contracts.Version2.Company.CustomList)

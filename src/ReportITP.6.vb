@@ -95,6 +95,7 @@ Partial Module ReportITP
                     End If
                     TotQtySold = XQty
                     sShippingMethod = InvceShipVia(LineSub)
+                    XLocationUID = InvceLocnUID(LineSub)
                     If RptNo = "ITSITM" Then
                         ' With item totals, location summaries or item groups, all customers and
                         ' shipping addresses share slot 0. Rows then split by item only, and the
@@ -388,7 +389,7 @@ Partial Module ReportITP
                     ItmForeignCode(ITSub) = sCrtForeignCode
                     ItmForeignInclSales(ITSub) += ForeignInclAmt
                     ItmForeignExclSales(ITSub) += ForeignExclAmt
-                    ItmLocationUID(ITSub) = sCrtLocnUID
+                    ItmLocationUID(ITSub) = XLocationUID
                     ItmMerged(ITSub) = 0
                     ItmStatus(ITSub) = sXStatus
                     ' This is assigned, not summed, so the row keeps the last line's TotalTax

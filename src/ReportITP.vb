@@ -224,6 +224,7 @@ Partial Module ReportITP
             If SortByLocation Then FilterByCustGroup = 0 : FilterByItemGroup = 0 : ReportByCustGroup = 0 : ReportByItemGroup = 0 : SummariseByLocn = 0
             If SummariseByLocn Then SortByLocation = 0 : FilterByCustGroup = 0 : FilterByItemGroup = 0 : ReportByCustGroup = 0 : ReportByItemGroup = 0
             If SortByLocation Or SummariseByLocn Then ItemTotalsOnly = 0 : SeparateLocations = -1
+            If (SortByLocation Or SummariseByLocn) And LocationsHaveBeenRead = False Then GetLocations(TotLocnSub, MaxLocnSub)
             If NoCostCols = 0 Then InclQty = 0 : InclPrice = 0
             FilterITSM.Dispose()
         End If
@@ -1261,7 +1262,7 @@ SkipSortEntry:
                 Else
                     sXCustName = Left(DT_CustName(CustSub), FullCustNameLen) : sXCustDisplayID = DT_CustDisplayID(CustSub)
                 End If
-                If FilterByItemGroup Or ReportByItemGroup Then
+                If FilterByItemGroup Or ReportByItemGroup Or SummariseByLocn Then
                     XGroupID = ItmCustListItemID(ArySub)
                     sListType = "I" : GetListText(XGroupID, sGroupName, TotListSub, GroupNameLen)
                     sCrtItemGroup = Left(sGroupName, GroupNameLen)
@@ -1743,7 +1744,7 @@ SkipItemEntry:
                             End If
                         Next I
                         If sCrtLocnCode = "" Then sCrtLocnName = "No Location allocated"
-                        sCrtLocnGroup = LTrim(sCrtLocnName)
+                        sCrtItemGroup = LTrim(sCrtLocnName)
                     End If
                     If FilterByItemGroup Or ReportByItemGroup Then
                         XGroupID = ItmCustListItemID(ITSub)

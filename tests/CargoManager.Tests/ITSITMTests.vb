@@ -141,4 +141,48 @@ Public Class ITSITMTests
                   SaveAs("ItsItm"))
         Assert.Contains("Grand Total||11490.96|5912.00|5578.96|0.94|51.00|115.92", SheetRows("ItsItm"))
     End Sub
+
+    <Fact>
+    Public Sub SummariseByLocationTotalsEachItemsSalesAtEachLocation()
+        RunReport(Months(10, 2026, 12, 2026),
+                  Dialog("FilterITSM", Sub(f)
+                                           SetOptions(CType(f, FilterITSM), Sub(o) o.OptSummLocn.Checked = True)
+                                           Click(f, "CmdOK")
+                                       End Sub),
+                  TickAll("FilterTickBoxes"),
+                  SaveAs("ItsItmLocn"))
+        Dim rows = SheetRows("ItsItmLocn").Where(Function(r) r <> "").ToList()
+        Dim first = RowAt(rows, "|Item|Description||Sales|Cost of Sales|Margin $|Margin %|Units|Av Cost")
+        ' Oct-Dec invoice lines by the location on each line (01, 02, 11), one line per item there.
+        Assert.Equal({"Main Warehouse",
+                      "|FD-300|Macadamia Nuts 1kg (Ctn 10)||788.14|450.00|338.14|0.75|3.00|150.00",
+                      "|HW-100|Steel Shelving Unit||2365.50|1200.00|1165.50|0.97|10.00|120.00",
+                      "|HW-110|Tool Chest 7 Drawer||1559.32|720.00|839.32|1.17|4.00|180.00",
+                      "|KIT-01|Workshop Starter Kit||1300.00|600.00|700.00|1.17|2.00|300.00",
+                      "|TX-200|Cotton Canvas Roll 50m||477.00|255.00|222.00|0.87|3.00|85.00",
+                      "|TX-210|Shade Cloth 3x10m||801.00|400.00|401.00|1.00|10.00|40.00",
+                      "Total Main Warehouse||||7290.96|3625.00|3665.96|1.01|32.00|113.28",
+                      "Wellington Depot",
+                      "|FD-300|Macadamia Nuts 1kg (Ctn 10)||1820.00|1050.00|770.00|0.73|7.00|150.00",
+                      "|FD-310|Roasted Coffee Beans 1kg (Ctn 6)||1050.00|576.00|474.00|0.82|6.00|96.00",
+                      "|HW-100|Steel Shelving Unit||996.00|480.00|516.00|1.08|4.00|120.00",
+                      "Total Wellington Depot||||3866.00|2106.00|1760.00|0.84|17.00|123.88",
+                      "Christchurch Store",
+                      "|FD-310|Roasted Coffee Beans 1kg (Ctn 6)||175.00|96.00|79.00|0.82|1.00|96.00",
+                      "|TX-200|Cotton Canvas Roll 50m||159.00|85.00|74.00|0.87|1.00|85.00",
+                      "Total Christchurch Store||||334.00|181.00|153.00|0.85|2.00|90.50",
+                      "Grand Total||||11490.96|5912.00|5578.96|0.94|51.00|115.92"}, rows.Skip(first + 1).ToArray())
+        ' Sorting by location puts each item's customers under the location they were sold from.
+        RunReport(Months(10, 2026, 12, 2026),
+                  Dialog("FilterITSM", Sub(f)
+                                           SetOptions(CType(f, FilterITSM), Sub(o) o.OptSortLocn.Checked = True)
+                                           Click(f, "CmdOK")
+                                       End Sub),
+                  TickAll("FilterTickBoxes"),
+                  SaveAs("ItsItmSortLocn"))
+        rows = SheetRows("ItsItmSortLocn")
+        Assert.True(RowAt(rows, "Main Warehouse") < RowAt(rows, "Total Main Warehouse||||7290.96|3625.00|3665.96|1.01|32.00|113.28"))
+        Assert.True(RowAt(rows, "Wellington Depot") < RowAt(rows, "|||Wellington Trade Centre Ltd|1820.00|1050.00|770.00|0.73|7.00|150.00"))
+        Assert.DoesNotContain("No Location allocated", rows)
+    End Sub
 End Class

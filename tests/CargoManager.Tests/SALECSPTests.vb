@@ -86,4 +86,35 @@ Public Class SALECSPTests
         Assert.Single(Messages)
         Assert.StartsWith("Total Sales = 13540.96", Messages(0))
     End Sub
+
+    <Fact>
+    Public Sub TerritoryAndIndustryStayRightAfterAnotherReportRebuildsTheCustomLists()
+        ResetData()
+        ' The first run reads the customers; the transfer's filter then numbers the custom lists afresh.
+        RunJob(Sub(main)
+                   main.MnuRptSalesCustSP.PerformClick()
+                   main.MnuRptInvTransfer.PerformClick()
+                   main.MnuRptSalesCustSP.PerformClick()
+               End Sub,
+               Months(10, 2026, 12, 2026), Filter(False, " All Salespersons", False), ToExcel, Reply(DialogResult.Yes), SaveAs("SaleCspBefore"),
+               Months(10, 2026, 12, 2026),
+               Dialog("FilterTransferBill", Sub(f)
+                                                Dim o = CType(f, FilterTransferBill)
+                                                o.OptTransfer.Checked = True : o.OptNotSuppl.Checked = True : o.OptSortItem.Checked = True : o.OptLocn.Checked = True
+                                                o.CmbFromLocn.SelectedIndex = o.CmbFromLocn.FindStringExact("Main Warehouse")
+                                                o.CmbToLocn.SelectedIndex = o.CmbToLocn.FindStringExact("Wellington Depot")
+                                                o.CmbMths.SelectedIndex = o.CmbMths.FindStringExact(" 3 Months")
+                                                f.BeginInvoke(Sub() Click(f, "Exit_Renamed"))
+                                            End Sub),
+               SaveAs("InvTfrBetween"),
+               Months(10, 2026, 12, 2026), Filter(False, " All Salespersons", False), ToExcel, Reply(DialogResult.Yes), SaveAs("SaleCspAfter"))
+        Dim rows = SheetRows("SaleCspAfter")
+        Dim first = RowAt(rows, "Card ID|Customer Name|Identifier|Territory|Industry|Rebate GL|Rebate %|Salesperson|Sales|COS|GP Value|GP %|Rebate|Adjusted Sales|Adjusted GP$|Adjusted GP%|Comm Rate|Commission|Budgeted Sales|Budgeted GP%|Budget Variance")
+        ' Territory is the customer's first list (Region) in the sample; the second list is unused.
+        Assert.Equal({"AKLHW|Auckland Hardware Supplies Ltd|TA-AKLHW|North Island|",
+                      "ISLTRD|Island Traders LLC|TA-ISLTRD|Overseas|",
+                      "WLGTC|Wellington Trade Centre Ltd|TA-WLGTC|North Island|",
+                      "WILSAR|Wilson, Sarah|TA-WILSAR|South Island|"},
+                     rows.Skip(first + 2).Take(4).Select(Function(r) String.Join("|", r.Split("|"c).Take(5))).ToArray())
+    End Sub
 End Class
