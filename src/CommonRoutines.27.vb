@@ -172,4 +172,21 @@ Partial Module CommonRoutines
         Return False
     End Function
 
+    ''' <summary>
+    ''' Fills a combo with the names of the custom lists of one type ("C", "I" or "S") and selects
+    ''' sCurrent, or else the first name.
+    ''' </summary>
+    Friend Sub FillListNames(ByVal Cmb As System.Windows.Forms.ComboBox, ByVal sType As String, ByVal sCurrent As String)
+        Dim ListSub As Integer
+        Cmb.Items.Clear()
+        For ListSub = 1 To TotListSub
+            If CustomListType(ListSub) = sType AndAlso CustomListName(ListSub) <> "" AndAlso Not Cmb.Items.Contains(CustomListName(ListSub)) Then Cmb.Items.Add(CustomListName(ListSub))
+        Next ListSub
+        If sCurrent <> "" AndAlso Cmb.Items.Contains(sCurrent) Then
+            Cmb.SelectedItem = sCurrent
+        ElseIf Cmb.Items.Count > 0 Then
+            Cmb.SelectedIndex = 0
+        End If
+    End Sub
+
 End Module

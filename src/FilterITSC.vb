@@ -64,19 +64,6 @@ Public Class FilterITSC
         EnableControls()
     End Sub
 
-    Private Sub FillListNames(ByVal Cmb As System.Windows.Forms.ComboBox, ByVal sType As String, ByVal sCurrent As String)
-        Dim ListSub As Integer
-        Cmb.Items.Clear()
-        For ListSub = 1 To TotListSub
-            If CustomListType(ListSub) = sType AndAlso CustomListName(ListSub) <> "" AndAlso Not Cmb.Items.Contains(CustomListName(ListSub)) Then Cmb.Items.Add(CustomListName(ListSub))
-        Next ListSub
-        If sCurrent <> "" AndAlso Cmb.Items.Contains(sCurrent) Then
-            Cmb.SelectedItem = sCurrent
-        ElseIf Cmb.Items.Count > 0 Then
-            Cmb.SelectedIndex = 0
-        End If
-    End Sub
-
     Private Sub EnableControls()
         Dim ByCustGroup As Boolean = OptFilterCustGroup.Checked Or OptReportCustGroup.Checked
         ChkIdentifiers.Enabled = ByCustGroup
