@@ -85,9 +85,9 @@ Partial Module CommonRoutines
     End Function
 
     ''' <summary>
-    ''' Shows FilterTickBoxes with the entries the caller put in its list, all ticked, and marks
-    ''' the ticked ones in AryTBItemSelected(0 To LastSub). FilterTickBoxes refuses OK with nothing
-    ''' ticked; False when cancelled.
+    ''' Shows FilterTickBoxes with the entries the caller put in its list, all ticked; for the key
+    ''' sKey it marks the ticked ones in AryTBItemSelected(0 To LastSub). FilterTickBoxes refuses OK
+    ''' with nothing ticked; False when cancelled.
     ''' </summary>
     Friend Function AskTickedEntries(ByVal sWhat As String, ByVal sKey As String, ByVal LastSub As Integer) As Boolean
         FilterTickBoxes.Text = sWhat
@@ -102,10 +102,6 @@ Partial Module CommonRoutines
             MainWrapup()
             Return False
         End If
-        ' FilterTickBoxes marks AryTBItemSelected only for the keys it knows, so the ticks are read here.
-        For Each Ticked As CLstItem In FilterTickBoxes.LstGroup.CheckedItems
-            AryTBItemSelected(Ticked.ItemID) = -1
-        Next
         Return True
     End Function
 

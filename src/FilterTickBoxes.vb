@@ -71,9 +71,11 @@ Friend Class FilterTickBoxes
                 If CurrentArray = "LCSTSPL" Then AllCommonStuff.AryTBItemSelected(TBItemSub) = -1
                 If CurrentArray = "PICKLOCN" Then AllCommonStuff.AryTBItemSelected(TBItemSub) = -1
                 If CurrentArray = "PURCHCRY" Then AllCommonStuff.AryTBItemSelected(TBItemSub) = -1
+                If CurrentArray = "PRCHITM" Then AllCommonStuff.AryTBItemSelected(TBItemSub) = -1
                 If CurrentArray = "REORDER-IT" Then AllCommonStuff.AryTBItemSelected(TBItemSub) = -1
                 If CurrentArray = "REORDER-SP" Then AllCommonStuff.AryTBSupplierSelected(TBItemSub) = -1
                 If CurrentArray = "SALECRY" Then AllCommonStuff.AryTBItemSelected(TBItemSub) = -1
+                If CurrentArray = "SALEITM" Then AllCommonStuff.AryTBItemSelected(TBItemSub) = -1
                 If CurrentArray = "SHIPITEM" Then AllCommonStuff.AryTBItemSelected(TBItemSub) = -1
                 If CurrentArray = "SHIPRCD" Then AllCommonStuff.AryTBItemSelected(TBItemSub) = -1
                 AllCommonStuff.NbrSelected = AllCommonStuff.NbrSelected + 1

@@ -36,23 +36,11 @@ Module ReportINVDTL
         End If
 
         ' Every item starts ticked; the user unticks the ones to leave out.
-        ReDim AryTBItemSelected(TotItemSub)
         FilterTickBoxes.LstGroup.Items.Clear()
         For Each ItemSub In ItemsByCode()
             FilterTickBoxes.LstGroup.Items.Add(New CLstItem(ItemCode(ItemSub) & "   " & ItemName(ItemSub), ItemSub))
-            FilterTickBoxes.LstGroup.SetItemChecked(FilterTickBoxes.LstGroup.Items.Count - 1, True)
         Next ItemSub
-        FilterTickBoxes.TotTBSub = TotItemSub
-        FilterTickBoxes.CurrentArray = "INVDTL"
-        FilterTickBoxes.Text = "Items"
-        FilterTickBoxes.LblHeading.Text = "Select your Items"
-        FilterTickBoxes.CanPreSelect = True
-        FilterTickBoxes.Showing = True
-        FilterTickBoxes.ShowDialog()
-        If ExitOkay = False Then
-            MainWrapup()
-            Exit Sub
-        End If
+        If Not AskTickedEntries("Items", "INVDTL", TotItemSub) Then Exit Sub
 
         OutputFileType = "EXCEL"
         GetOutputFileName(ExitOkay, OutputFileType)

@@ -104,7 +104,6 @@ Module ReportINVLCN
         If Okay = False Then Exit Sub
 
         ' The tick list holds the items that have stock rows; all start ticked.
-        ReDim AryTBItemSelected(TotItemSub)
         FilterTickBoxes.LstGroup.Items.Clear()
         For Each ItemSub In ItemsByCode()
             Found = False
@@ -118,20 +117,7 @@ Module ReportINVLCN
             MainWrapup()
             Exit Sub
         End If
-        For I = 0 To FilterTickBoxes.LstGroup.Items.Count - 1
-            FilterTickBoxes.LstGroup.SetItemChecked(I, True)
-        Next I
-        FilterTickBoxes.TotTBSub = FilterTickBoxes.LstGroup.Items.Count
-        FilterTickBoxes.CurrentArray = "INVLCN"
-        FilterTickBoxes.Text = "Items"
-        FilterTickBoxes.LblHeading.Text = "Select your Items"
-        FilterTickBoxes.CanPreSelect = True
-        FilterTickBoxes.Showing = True
-        FilterTickBoxes.ShowDialog()
-        If ExitOkay = False Then
-            MainWrapup()
-            Exit Sub
-        End If
+        If Not AskTickedEntries("Items", "INVLCN", TotItemSub) Then Exit Sub
 
         OutputFileType = "EXCEL"
         GetOutputFileName(ExitOkay, OutputFileType)

@@ -76,7 +76,6 @@ Module ReportITSVOL
         For SimpleSub = 1 To TotSimpleSub
             If SaleLineWanted(SimpleSub) Then ItemSold(SmplItemSub(SimpleSub)) = True
         Next SimpleSub
-        ReDim AryTBItemSelected(TotItemSub)
         FilterTickBoxes.LstGroup.Items.Clear()
         For Each ItemSub In ItemsByCode()
             If ItemSold(ItemSub) Then FilterTickBoxes.LstGroup.Items.Add(New CLstItem(ItemCode(ItemSub) & "   " & ItemName(ItemSub), ItemSub))
@@ -86,20 +85,7 @@ Module ReportITSVOL
             MainWrapup()
             Exit Sub
         End If
-        For I = 0 To FilterTickBoxes.LstGroup.Items.Count - 1
-            FilterTickBoxes.LstGroup.SetItemChecked(I, True)
-        Next I
-        FilterTickBoxes.TotTBSub = FilterTickBoxes.LstGroup.Items.Count
-        FilterTickBoxes.CurrentArray = "ITSVOL"
-        FilterTickBoxes.Text = "Items"
-        FilterTickBoxes.LblHeading.Text = "Select your Items"
-        FilterTickBoxes.CanPreSelect = True
-        FilterTickBoxes.Showing = True
-        FilterTickBoxes.ShowDialog()
-        If ExitOkay = False Then
-            MainWrapup()
-            Exit Sub
-        End If
+        If Not AskTickedEntries("Items", "ITSVOL", TotItemSub) Then Exit Sub
 
         ' One row per sale line (detail), or per item, customer and item, or customer (summary).
         OneLine = SortbyCustomer And OneLinePerCustomer <> 0 And DetailFormat = 0
