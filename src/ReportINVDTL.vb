@@ -72,11 +72,7 @@ Module ReportINVDTL
             If AryTBItemSelected(ItemSub) = 0 Then Continue For
 
             ' Demo mode stops after 30 lines, leaving the notice as the last row.
-            If RunMode = "Demo" And TotLines > 30 And Not Lorlaro Then
-                XLWS.Cells(XLRow, "A").Value = sCeasePrinting
-                PrtCancelled = True
-                Exit For
-            End If
+            If DemoLimitReached() Then Exit For
 
             SupplSub = 0
             If ItemSupplierUID(ItemSub) <> "" And TotSupplSub > 0 Then SupplSub = BinarySearch(ArySupplUID, ItemSupplierUID(ItemSub), TotSupplSub)

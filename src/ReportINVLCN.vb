@@ -158,11 +158,7 @@ Module ReportINVLCN
             If AryTBItemSelected(ItemSub) = 0 Then Continue For
 
             ' Demo mode stops after 30 lines, leaving the notice as the last row.
-            If RunMode = "Demo" And TotLines > 30 And Not Lorlaro Then
-                XLWS.Cells(XLRow, "A").Value = sCeasePrinting
-                PrtCancelled = True
-                Exit For
-            End If
+            If DemoLimitReached() Then Exit For
 
             ReDim ItemQty(TotLocnSub)
             ItemTot = 0

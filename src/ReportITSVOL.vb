@@ -205,11 +205,7 @@ Module ReportITSVOL
         sLastMajor = Nothing
         For SortSub = 1 To TotRows
             ' Demo mode stops after 30 lines, leaving the notice as the last row.
-            If RunMode = "Demo" And TotLines > 30 And Not Lorlaro Then
-                XLWS.Cells(XLRow, "A").Value = sCeasePrinting
-                PrtCancelled = True
-                Exit For
-            End If
+            If DemoLimitReached() Then Exit For
 
             RowSub = Val(Mid(SortArray(SortSub), 81, 6))
             ItemSub = RowItemSub(RowSub)
