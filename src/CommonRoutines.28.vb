@@ -1,4 +1,3 @@
-Imports MYOB.AccountRight.SDK.Contracts.Version2
 Imports MYOB.AccountRight.SDK.Contracts.Version2.Sale
 Imports MYOB.AccountRight.SDK.Services.Sale
 
@@ -15,8 +14,7 @@ Partial Module CommonRoutines
                         ByRef XSalespersonID As Integer, ByRef sXSalesPerson As String, ByRef XBalance As Decimal)
 
         Dim OrderSrv As New ItemOrderService(APIConfig, Nothing, APITokens)
-        Dim Orders As PagedCollection(Of ItemOrder)
-        Dim AllOrders As New List(Of ItemOrder)
+        Dim AllOrders As List(Of ItemOrder)
 
         If SalesByDate Then ReadingDBase.Msg.Text = "Requesting Item Sales Orders ..." : ReadingDBase.Show()
         Try
@@ -25,12 +23,7 @@ Partial Module CommonRoutines
             Else
                 sX = "?$filter=Date ge datetime'" & sAPIFromDate & "' and Date lt datetime'" & sAPIToDatePlusOne & "'"
             End If
-            Orders = OrderSrv.GetRange(APIDataFile, sX, APICredentials)
-            AllOrders.AddRange(Orders.Items)
-            While Orders.NextPageLink IsNot Nothing
-                Orders = OrderSrv.GetRange(APIDataFile, Orders.NextPageLink.Query, APICredentials)
-                AllOrders.AddRange(Orders.Items)
-            End While
+            AllOrders = ReadAllPages(OrderSrv, sX)
         Catch ex As Exception
             ReadingDBase.Close()
             MessageBox.Show("Error when reading Item Sales Orders - " & vbNewLine & SelreliaExceptionInterpreter.InterpretMYOBException(ex), "An Error has occured ")

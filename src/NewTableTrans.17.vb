@@ -212,23 +212,13 @@ Partial Module NewTableTrans
     ''' </summary>
     Private Sub ReadTransferMoney()
         Dim TransferService As New MYOB.AccountRight.SDK.Services.GeneralLedger.JournalTransactionService(APIConfig, Nothing, APITokens)
-        Dim TransferPage As MYOB.AccountRight.SDK.Contracts.Version2.PagedCollection(Of MYOB.AccountRight.SDK.Contracts.Version2.GeneralLedger.JournalTransaction)
-        Dim Transfers As New Collection
+        Dim Transfers As List(Of MYOB.AccountRight.SDK.Contracts.Version2.GeneralLedger.JournalTransaction)
         Dim Transfer As MYOB.AccountRight.SDK.Contracts.Version2.GeneralLedger.JournalTransaction
         Dim TrnLineNbr As Integer
 
         Try
             sX = "?$filter=DateOccurred ge datetime'" & sAPIFromDate & "' and DateOccurred lt datetime'" & sAPIToDatePlusOne & "'"
-            TransferPage = TransferService.GetRange(APIDataFile, sX, APICredentials)
-            For Each Transfer In TransferPage.Items
-                Transfers.Add(Transfer)
-            Next
-            While TransferPage.NextPageLink IsNot Nothing
-                TransferPage = TransferService.GetRange(APIDataFile, TransferPage.NextPageLink.Query, APICredentials)
-                For Each Transfer In TransferPage.Items
-                    Transfers.Add(Transfer)
-                Next
-            End While
+            Transfers = ReadAllPages(TransferService, sX)
             Progress.Text = "Reading Transfer Money"
         Catch ex As Exception
             sX = "No Transfer Money entries found"
