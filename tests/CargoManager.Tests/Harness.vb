@@ -78,6 +78,8 @@ Public Module Harness
                                                                timer.Start()
                                                            End Try
                                                        End Sub
+                                ' The program reads dates day first (WinDateFormat "DMY"), as its users write them.
+                                Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
                                 timer.Start()
                                 Try
                                     job()

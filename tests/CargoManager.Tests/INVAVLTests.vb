@@ -1,18 +1,8 @@
-Imports System.Globalization
-Imports System.Threading
-
 Public Class INVAVLTests
     <Fact>
     Public Sub InventoryAvailabilityGivesStockOrdersAndSalesOfTheTickedItems()
         ResetData()
-        ' The report reads invoice dates day first, as its users (New Zealand) write them.
-        RunUI(Sub()
-                  Thread.CurrentThread.CurrentCulture = New CultureInfo("en-GB")
-                  Dim main = Global.CargoManager.My.MyProject.Forms.Main_Form
-                  main.Show()
-                  main.MnuRptInvAvail.PerformClick()
-                  main.Close()
-              End Sub,
+        RunJob(Sub(main) main.MnuRptInvAvail.PerformClick(),
               Months(10, 2026, 12, 2026),
               Dialog("FilterInvAvailability", Sub(f)
                                                   Dim o = CType(f, FilterInvAvailability)

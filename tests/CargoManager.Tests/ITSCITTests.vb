@@ -1,17 +1,8 @@
-Imports System.Globalization
-Imports System.Threading
-
 Public Class ITSCITTests
-    ''' <summary>Runs Reports ▸ Sales by Customer (With Item); sale dates are read day first, as its users write them.</summary>
+    ''' <summary>Runs Reports ▸ Sales by Customer (With Item).</summary>
     Private Shared Sub RunReport(ByVal ParamArray answers() As Answer)
         ResetData()
-        RunUI(Sub()
-                  Thread.CurrentThread.CurrentCulture = New CultureInfo("en-GB")
-                  Dim main = Global.CargoManager.My.MyProject.Forms.Main_Form
-                  main.Show()
-                  main.MnuRptSalesCustomerItem.PerformClick()
-                  main.Close()
-              End Sub, answers)
+        RunJob(Sub(main) main.MnuRptSalesCustomerItem.PerformClick(), answers)
     End Sub
 
     ''' <summary>Answers FilterITSC: invoices, converted to local, sorted by customer name, then the given changes.</summary>

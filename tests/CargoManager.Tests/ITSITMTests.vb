@@ -1,17 +1,8 @@
-Imports System.Globalization
-Imports System.Threading
-
 Public Class ITSITMTests
-    ''' <summary>Runs Reports ▸ Sales by Item (With Customer); sale dates are read day first, as its users write them.</summary>
+    ''' <summary>Runs Reports ▸ Sales by Item (With Customer).</summary>
     Private Shared Sub RunReport(ByVal ParamArray answers() As Answer)
         ResetData()
-        RunUI(Sub()
-                  Thread.CurrentThread.CurrentCulture = New CultureInfo("en-GB")
-                  Dim main = Global.CargoManager.My.MyProject.Forms.Main_Form
-                  main.Show()
-                  main.MnuRptSalesItemCustomer.PerformClick()
-                  main.Close()
-              End Sub, answers)
+        RunJob(Sub(main) main.MnuRptSalesItemCustomer.PerformClick(), answers)
     End Sub
 
     ''' <summary>Fills FilterITSM: invoices, by item number, no locations or groups, cost columns, then the given changes.</summary>

@@ -1,17 +1,9 @@
-Imports System.Globalization
 Imports System.IO
-Imports System.Threading
 
 Public Class LNDCOSTTests
-    ''' <summary>Runs Inventory Landed Costs from the Reports menu, dates read day first as its users write them.</summary>
+    ''' <summary>Runs Inventory Landed Costs from the Reports menu.</summary>
     Private Shared Sub RunLandedCosts(ByVal ParamArray answers() As Answer)
-        RunUI(Sub()
-                  Thread.CurrentThread.CurrentCulture = New CultureInfo("en-GB")
-                  Dim main = Global.CargoManager.My.MyProject.Forms.Main_Form
-                  main.Show()
-                  main.MnuRptLandedCost.PerformClick()
-                  main.Close()
-              End Sub, answers)
+        RunJob(Sub(main) main.MnuRptLandedCost.PerformClick(), answers)
     End Sub
 
     ''' <summary>Ticks the list entries that start with one of the "+"-joined texts, then clicks OK.</summary>

@@ -1,19 +1,6 @@
-Imports System.Globalization
 Imports System.IO
-Imports System.Threading
 
 Public Class REORDERTests
-    ''' <summary>Starts the main window with dates read day first, as its users write them, and runs the job.</summary>
-    Private Shared Sub Run(ByVal job As Action(Of Main_Form), ByVal ParamArray answers() As Answer)
-        RunUI(Sub()
-                  Thread.CurrentThread.CurrentCulture = New CultureInfo("en-GB")
-                  Dim main = Global.CargoManager.My.MyProject.Forms.Main_Form
-                  main.Show()
-                  job(main)
-                  If Not main.IsDisposed Then main.Close()
-              End Sub, answers)
-    End Sub
-
     ''' <summary>Picks "Inventory ReOrders" in the reports grid and clicks Select.</summary>
     Private Shared Sub FromTheGrid(ByVal main As Main_Form)
         main.CmdReports.PerformClick()
@@ -35,7 +22,7 @@ Public Class REORDERTests
     <Fact>
     Public Sub TheStaticFormFromTheGridGivesEachItemsSalesStockOrdersAndBills()
         ResetData()
-        Run(AddressOf FromTheGrid, TickAll("FilterTickBoxes"), TickAll("FilterTickBoxes"), SaveAs("ReOrderS"))
+        RunJob(AddressOf FromTheGrid, TickAll("FilterTickBoxes"), TickAll("FilterTickBoxes"), SaveAs("ReOrderS"))
         Dim rows = SheetRows("ReOrderS")
         Assert.Contains("01/12/2025 to 30/11/2026", rows.Select(Function(r) r.Trim("|"c)))
         Dim at = RowAt(rows, "HW-100|Steel Shelving Unit")
@@ -58,7 +45,7 @@ Public Class REORDERTests
         ResetData()
         File.AppendAllText(Path.Combine(Folder, "CargoSettings.Ini"), "IncludeShippingRecords=-1" & vbCrLf)
         Try
-            Run(AddressOf FromTheGrid,
+            RunJob(AddressOf FromTheGrid,
                 TickAll("FilterTickBoxes"),
                 Dialog("FilterFileTerms", Sub(f) f.BeginInvoke(Sub() Click(f, "Exit_Renamed"))),
                 Dialog("FilterFileTerms", Sub(f) Click(f, "Command1")))
@@ -74,7 +61,7 @@ Public Class REORDERTests
     <Fact>
     Public Sub TheActiveFormChosenInPreferencesComputesTheReOrderForOneSupplier()
         ResetData()
-        Run(Sub(main)
+        RunJob(Sub(main)
                 main.MnuPrefs.PerformClick()
                 main.MnuRptReOrder.PerformClick()
             End Sub,
@@ -125,7 +112,7 @@ Public Class REORDERTests
         Assert.Single(Split(File.ReadAllText(data), line).Skip(1))
         File.WriteAllText(data, File.ReadAllText(data).Replace(line, line.Replace(":10,", ":60,")))
         Dim offered As String() = Nothing
-        Run(Sub(main)
+        RunJob(Sub(main)
                 main.MnuPrefs.PerformClick()
                 main.MnuRptReOrder.PerformClick()
             End Sub,

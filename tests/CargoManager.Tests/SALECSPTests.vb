@@ -1,16 +1,7 @@
-Imports System.Globalization
-Imports System.Threading
-
 Public Class SALECSPTests
-    ''' <summary>Runs Reports ▸ Sales by Customer (With Salesperson); sale dates are read day first, as its users write them.</summary>
+    ''' <summary>Runs Reports ▸ Sales by Customer (With Salesperson).</summary>
     Private Shared Sub RunReport(ByVal ParamArray answers() As Answer)
-        RunUI(Sub()
-                  Thread.CurrentThread.CurrentCulture = New CultureInfo("en-GB")
-                  Dim main = Global.CargoManager.My.MyProject.Forms.Main_Form
-                  main.Show()
-                  main.MnuRptSalesCustSP.PerformClick()
-                  main.Close()
-              End Sub, answers)
+        RunJob(Sub(main) main.MnuRptSalesCustSP.PerformClick(), answers)
     End Sub
 
     Private Shared Function Filter(ByVal monthly As Boolean, ByVal salesperson As String, ByVal excludeZero As Boolean) As Answer

@@ -1,16 +1,7 @@
-Imports System.Globalization
-Imports System.Threading
-
 Public Class SALEORDTests
-    ''' <summary>Runs Reports ▸ Sales Order Status; order dates are shown day first, as its users write them.</summary>
+    ''' <summary>Runs Reports ▸ Sales Order Status.</summary>
     Private Shared Sub RunReport(ByVal ParamArray answers() As Answer)
-        RunUI(Sub()
-                  Thread.CurrentThread.CurrentCulture = New CultureInfo("en-GB")
-                  Dim main = Global.CargoManager.My.MyProject.Forms.Main_Form
-                  main.Show()
-                  main.MnuRptSalesOrderStatus.PerformClick()
-                  main.Close()
-              End Sub, answers)
+        RunJob(Sub(main) main.MnuRptSalesOrderStatus.PerformClick(), answers)
     End Sub
 
     Private Shared Function Status(ByVal byItem As Boolean, ByVal location As String) As Answer
