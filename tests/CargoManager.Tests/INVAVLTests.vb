@@ -14,16 +14,8 @@ Public Class INVAVLTests
                                                   o.NudMonths.Value = 0
                                                   Click(f, "CmdOK")
                                               End Sub),
-              Dialog("FilterTickBoxes", Sub(f)
-                                            Click(f, "CmdNone")
-                                            f.BeginInvoke(Sub() Click(f, "Exit_Renamed"))
-                                        End Sub),
-              Dialog("FilterTickBoxes", Sub(f)
-                                            Dim t = CType(f, FilterTickBoxes)
-                                            Click(f, "CmdAll")
-                                            t.LstGroup.SetItemChecked(t.LstGroup.Items.Cast(Of Object).ToList().FindIndex(Function(i) i.ToString().StartsWith("HW-110")), False)
-                                            Click(f, "Exit_Renamed")
-                                        End Sub),
+              NothingTicked(),
+              TickAllBut("HW-110"),
               SaveAs("InvAvl"))
         Assert.Contains("Please select an entry or Cancel", Messages)
         Dim rows = SheetRows("InvAvl")

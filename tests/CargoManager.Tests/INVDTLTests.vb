@@ -3,16 +3,8 @@ Public Class INVDTLTests
     Public Sub ItemDetailsGivesOneRowPerTickedItemAfterRefusingNoTicks()
         ResetData()
         RunJob(Sub(main) main.MnuRptItemDtls.PerformClick(),
-               Dialog("FilterTickBoxes", Sub(f)
-                                             Click(f, "CmdNone")
-                                             f.BeginInvoke(Sub() Click(f, "Exit_Renamed"))
-                                         End Sub),
-               Dialog("FilterTickBoxes", Sub(f)
-                                             Dim t = CType(f, FilterTickBoxes)
-                                             Click(f, "CmdAll")
-                                             t.LstGroup.SetItemChecked(t.LstGroup.Items.Cast(Of Object).ToList().FindIndex(Function(i) i.ToString().StartsWith("SV-FRT")), False)
-                                             Click(f, "Exit_Renamed")
-                                         End Sub),
+               NothingTicked(),
+               TickAllBut("SV-FRT"),
                SaveAs("InvDtl"))
         Assert.Contains("Please select an entry or Cancel", Messages)
         Dim rows = SheetRows("InvDtl")

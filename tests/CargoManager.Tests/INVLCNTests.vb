@@ -3,16 +3,8 @@ Public Class INVLCNTests
     Public Sub InventoryLocationsGivesTheStockOfTheTickedItemsAtEachLocation()
         ResetData()
         RunJob(Sub(main) main.MnuRptLocations.PerformClick(),
-               Dialog("FilterTickBoxes", Sub(f)
-                                             Click(f, "CmdNone")
-                                             f.BeginInvoke(Sub() Click(f, "Exit_Renamed"))
-                                         End Sub),
-               Dialog("FilterTickBoxes", Sub(f)
-                                             Dim t = CType(f, FilterTickBoxes)
-                                             Click(f, "CmdAll")
-                                             t.LstGroup.SetItemChecked(t.LstGroup.Items.Cast(Of Object).ToList().FindIndex(Function(i) i.ToString().StartsWith("TX-210")), False)
-                                             Click(f, "Exit_Renamed")
-                                         End Sub),
+               NothingTicked(),
+               TickAllBut("TX-210"),
                SaveAs("InvLcn"))
         Assert.Contains("Please select an entry or Cancel", Messages)
         Dim rows = SheetRows("InvLcn")

@@ -18,24 +18,12 @@ Public Class ITSCITTests
                                     End Sub)
     End Function
 
-    Private Shared Function Untick(ByVal entry As String) As Answer
-        Return Dialog("FilterTickBoxes", Sub(f)
-                                             Dim t = CType(f, FilterTickBoxes)
-                                             Click(f, "CmdAll")
-                                             t.LstGroup.SetItemChecked(t.LstGroup.Items.Cast(Of Object).ToList().FindIndex(Function(i) i.ToString() = entry), False)
-                                             Click(f, "Exit_Renamed")
-                                         End Sub)
-    End Function
-
     <Fact>
     Public Sub SalesByCustomerListsTheItemsSoldToEachChosenCustomerWithTotals()
         RunReport(Months(10, 2026, 12, 2026),
                   Options(Sub(o) Return),
-                  Dialog("FilterTickBoxes", Sub(f)
-                                                Click(f, "CmdNone")
-                                                f.BeginInvoke(Sub() Click(f, "Exit_Renamed"))
-                                            End Sub),
-                  Untick("Wilson, Sarah"),
+                  NothingTicked(),
+                  TickAllBut("Wilson, Sarah"),
                   TickAll("FilterTickBoxes"),
                   SaveAs("ItsCit"))
         Assert.Contains("Please select an entry or Cancel", Messages)
@@ -90,13 +78,13 @@ Public Class ITSCITTests
     <Fact>
     Public Sub CustomerGroupsCollectTheirCustomersItemsInItemOrder()
         ' A customer left out of an earlier run counts again in the group report.
-        RunReport(Months(10, 2026, 12, 2026), Options(Sub(o) Return), Untick("Wilson, Sarah"), TickAll("FilterTickBoxes"), SaveAs("ItsCit"))
+        RunReport(Months(10, 2026, 12, 2026), Options(Sub(o) Return), TickAllBut("Wilson, Sarah"), TickAll("FilterTickBoxes"), SaveAs("ItsCit"))
         RunReport(Months(10, 2026, 12, 2026),
                   Options(Sub(o)
                               o.OptReportCustGroup.Checked = True
                               o.CmbCustList.SelectedItem = "Region"
                           End Sub),
-                  Untick("Overseas"),
+                  TickAllBut("Overseas"),
                   TickAll("FilterTickBoxes"),
                   SaveAs("ItsCitGroup"))
         Dim rows = SheetRows("ItsCitGroup")

@@ -26,12 +26,7 @@ Public Class ITSITMTests
                                                              Click(f, "CmdOK")
                                                          End Sub)
                                        End Sub),
-                  Dialog("FilterTickBoxes", Sub(f)
-                                                Dim t = CType(f, FilterTickBoxes)
-                                                Click(f, "CmdAll")
-                                                t.LstGroup.SetItemChecked(t.LstGroup.Items.Cast(Of Object).ToList().FindIndex(Function(i) i.ToString().StartsWith("HW-110")), False)
-                                                Click(f, "Exit_Renamed")
-                                            End Sub),
+                  TickAllBut("HW-110"),
                   SaveAs("ItsItm"))
         Assert.Contains("Please include Invoices or Sales Orders", Messages)
         Dim rows = SheetRows("ItsItm")

@@ -36,6 +36,24 @@ Public Module ReportSteps
                                 End Sub)
     End Function
 
+    ''' <summary>Answers FilterTickBoxes with nothing ticked and OK, which it refuses and stays open.</summary>
+    Public Function NothingTicked() As Answer
+        Return Dialog("FilterTickBoxes", Sub(f)
+                                             Click(f, "CmdNone")
+                                             f.BeginInvoke(Sub() Click(f, "Exit_Renamed"))
+                                         End Sub)
+    End Function
+
+    ''' <summary>Answers FilterTickBoxes with every entry ticked but the first that starts with the text.</summary>
+    Public Function TickAllBut(ByVal leftOut As String) As Answer
+        Return Dialog("FilterTickBoxes", Sub(f)
+                                             Dim t = CType(f, FilterTickBoxes)
+                                             Click(f, "CmdAll")
+                                             t.LstGroup.SetItemChecked(t.LstGroup.Items.Cast(Of Object).ToList().FindIndex(Function(i) i.ToString().StartsWith(leftOut)), False)
+                                             Click(f, "Exit_Renamed")
+                                         End Sub)
+    End Function
+
     ''' <summary>The rows of the saved workbook, each its cells joined by "|" (amounts as 0.00).</summary>
     Public Function SheetRows(ByVal name As String) As List(Of String)
         Dim rows As New List(Of String)

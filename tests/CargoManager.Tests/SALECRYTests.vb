@@ -12,10 +12,7 @@ Public Class SALECRYTests
                                             CType(f, FilterCurrency).CmbCurr.SelectedIndex = 0
                                             Click(f, "Exit_Renamed")
                                         End Sub),
-               Dialog("FilterTickBoxes", Sub(f)
-                                             Click(f, "CmdNone")
-                                             f.BeginInvoke(Sub() Click(f, "Exit_Renamed"))
-                                         End Sub),
+               NothingTicked(),
                TickAll("FilterTickBoxes"),
                SaveAs("SaleCry"))
         Assert.Contains("Please select an entry or Cancel", Messages)

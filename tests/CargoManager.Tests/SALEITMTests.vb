@@ -4,12 +4,7 @@ Public Class SALEITMTests
         ResetData()
         RunJob(Sub(main) main.MnuRptSalesItem.PerformClick(),
                Months(10, 2026, 12, 2026),
-               Dialog("FilterTickBoxes", Sub(f)
-                                             Dim t = CType(f, FilterTickBoxes)
-                                             Click(f, "CmdAll")
-                                             t.LstGroup.SetItemChecked(t.LstGroup.Items.Cast(Of Object).ToList().FindIndex(Function(i) i.ToString().StartsWith("KIT-01")), False)
-                                             Click(f, "Exit_Renamed")
-                                         End Sub),
+               TickAllBut("KIT-01"),
                SaveAs("SaleItm"))
         Dim rows = SheetRows("SaleItm")
         ' Item invoices of October to December 2026, by item number; KIT-01 was not chosen.
