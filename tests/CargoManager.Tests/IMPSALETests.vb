@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Reflection
 Imports Newtonsoft.Json.Linq
 Imports OfficeOpenXml
 
@@ -62,13 +61,7 @@ Public Class IMPSALETests
                                                 o.CmbMths.SelectedIndex = o.CmbMths.Items.Cast(Of Object).ToList().FindIndex(Function(i) i.ToString() = "Dec")
                                                 f.BeginInvoke(Sub() Click(f, "ShipButton"))
                                             End Sub),
-                Dialog("DialogForm", Sub(f)
-                                         ' Types the file's path in the open dialog and clicks Open.
-                                         Dim dlg = f.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
-                                         Dim part = Function(n As String) GetType(FileDialog).GetField(n, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dlg)
-                                         CType(part("fileNameComboBox"), ComboBox).Text = file
-                                         CType(part("openSaveButton"), Button).PerformClick()
-                                     End Sub),
+                OpenFile(file),
                 Dialog("FilterImportSales", Sub(f) Click(f, "Exit_Renamed"))}
     End Function
 

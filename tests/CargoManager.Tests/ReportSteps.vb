@@ -1,5 +1,6 @@
 Imports System.Globalization
 Imports System.IO
+Imports System.Reflection
 Imports OfficeOpenXml
 
 ''' <summary>
@@ -34,6 +35,16 @@ Public Module ReportSteps
                                     Click(f, "CmdAll")
                                     Click(f, "Exit_Renamed")
                                 End Sub)
+    End Function
+
+    ''' <summary>Answers the open-file dialog (behind FilePath's Change File): types the file's path and clicks Open.</summary>
+    Public Function OpenFile(ByVal file As String) As Answer
+        Return Dialog("DialogForm", Sub(f)
+                                        Dim dlg = f.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
+                                        Dim part = Function(n As String) GetType(FileDialog).GetField(n, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dlg)
+                                        CType(part("fileNameComboBox"), ComboBox).Text = file
+                                        CType(part("openSaveButton"), Button).PerformClick()
+                                    End Sub)
     End Function
 
     ''' <summary>Answers FilterTickBoxes with nothing ticked and OK, which it refuses and stays open.</summary>

@@ -44,25 +44,10 @@ Public Module ShippingSteps
     ''' </summary>
     Public Function ChooseShippingFile(ByVal file As String) As Answer()
         Return {Dialog("FilterFileLocation", Sub(f) f.BeginInvoke(Sub() Click(f, "ShipButton"))),
-                Dialog("DialogForm", Sub(f)
-                                         Dim all = AllControls(f)
-                                         Dim name = all.OfType(Of ComboBox).First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.Text = "")
-                                         Dim open = all.OfType(Of Button).First(Function(c) c.Text = "Open")
-                                         f.BeginInvoke(Sub()
-                                                           name.Text = file
-                                                           open.PerformClick()
-                                                       End Sub)
-                                     End Sub),
+                OpenFile(file),
                 Dialog("FilterFileLocation", Sub(f) Click(f, "Exit_Renamed"))}
     End Function
 
-    Private Function AllControls(ByVal c As Control) As List(Of Control)
-        Dim list As New List(Of Control) From {c}
-        For Each k As Control In c.Controls
-            list.AddRange(AllControls(k))
-        Next
-        Return list
-    End Function
 End Module
 
 Public Class SHIPRCDTests
