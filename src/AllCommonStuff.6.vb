@@ -134,10 +134,10 @@ Partial Module AllCommonStuff
         NewName = Main_Form.CDLSave.FileName
         For SlashPos = Len(NewName) To 1 Step -1
             sX = Mid(NewName, SlashPos, 1)
-            If sX = "\" Then Exit For
+            If sX = "\" Or sX = "/" Then Exit For
         Next SlashPos
-        ' When no backslash is found the loop finishes with SlashPos = 0, so the path is kept and
-        ' the whole text becomes the name.
+        ' When no separator ("\" or "/") is found the loop finishes with SlashPos = 0, so the path is
+        ' kept and the whole text becomes the name.
         If SlashPos Then
             NewOutPath = Left(NewName, SlashPos)
             NewOutName = Mid(NewName, SlashPos + 1)

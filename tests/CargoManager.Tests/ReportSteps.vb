@@ -20,13 +20,10 @@ Public Module ReportSteps
                                       End Sub)
     End Function
 
-    ''' <summary>Answers the save dialog with the workbook name, as the program takes it (backslash path).</summary>
+    ''' <summary>Answers the save dialog: types the workbook's full path, as this machine writes it, and clicks Save.</summary>
     Public Function SaveAs(ByVal name As String) As Answer
         If File.Exists(Path.Combine(Folder, name & ".XLSX")) Then File.Delete(Path.Combine(Folder, name & ".XLSX"))
-        Return Dialog("DialogForm", Sub(f)
-                                        Global.CargoManager.My.MyProject.Forms.Main_Form.CDLSave.FileName = Folder.Replace("/", "\") & "\" & name & ".xlsx"
-                                        f.DialogResult = DialogResult.OK
-                                    End Sub)
+        Return TypeFileName(Path.Combine(Folder, name & ".xlsx"))
     End Function
 
     ''' <summary>Answers FilterTickBoxes with every entry ticked.</summary>
@@ -39,6 +36,11 @@ Public Module ReportSteps
 
     ''' <summary>Answers the open-file dialog (behind FilePath's Change File): types the file's path and clicks Open.</summary>
     Public Function OpenFile(ByVal file As String) As Answer
+        Return TypeFileName(file)
+    End Function
+
+    ''' <summary>Answers a file dialog: types the path into its file-name box and clicks its Open or Save button.</summary>
+    Private Function TypeFileName(ByVal file As String) As Answer
         Return Dialog("DialogForm", Sub(f)
                                         Dim dlg = f.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
                                         Dim part = Function(n As String) GetType(FileDialog).GetField(n, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dlg)
