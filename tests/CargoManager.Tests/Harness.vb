@@ -94,7 +94,7 @@ Public Module Harness
                             End Sub)
         t.SetApartmentState(ApartmentState.STA)
         t.Start()
-        If Not t.Join(TimeSpan.FromMinutes(4)) Then Throw New TimeoutException("The job did not finish; messages: " & String.Join(" | ", Messages))
+        If Not t.Join(TimeSpan.FromMinutes(1)) Then Throw New TimeoutException("The job did not finish; messages: " & String.Join(" | ", Messages))
         If failure IsNot Nothing Then Throw New Exception("The job failed; messages: " & String.Join(" | ", Messages), failure)
         If pending.Count > 0 Then Throw New Exception("Dialog " & pending.Peek().FormName & " was not shown; messages: " & String.Join(" | ", Messages))
     End Sub
