@@ -144,16 +144,7 @@ Public Class IMPSALETests
         ' Inventory Availability counts the imported units (at no price) with the sample's sales.
         RunJob(Sub(main) main.MnuRptInvAvail.PerformClick(),
                Months(10, 2026, 12, 2026),
-               Dialog("FilterInvAvailability", Sub(f)
-                                                   Dim o = CType(f, FilterInvAvailability)
-                                                   o.OptSortItem.Checked = True
-                                                   o.OptShowAll.Checked = True
-                                                   o.ChkSales.Checked = True
-                                                   o.CmbCatgy.SelectedIndex = 0
-                                                   o.CmbList.SelectedIndex = 0
-                                                   o.NudMonths.Value = 0
-                                                   Click(f, "CmdOK")
-                                               End Sub),
+               AvailabilityWithSales(),
                TickAll("FilterTickBoxes"),
                SaveAs("InvAvlAfterImport"))
         Dim rows = SheetRows("InvAvlAfterImport")

@@ -4,16 +4,7 @@ Public Class INVAVLTests
         ResetData()
         RunJob(Sub(main) main.MnuRptInvAvail.PerformClick(),
               Months(10, 2026, 12, 2026),
-              Dialog("FilterInvAvailability", Sub(f)
-                                                  Dim o = CType(f, FilterInvAvailability)
-                                                  o.OptSortItem.Checked = True
-                                                  o.OptShowAll.Checked = True
-                                                  o.ChkSales.Checked = True
-                                                  o.CmbCatgy.SelectedIndex = 0
-                                                  o.CmbList.SelectedIndex = 0
-                                                  o.NudMonths.Value = 0
-                                                  Click(f, "CmdOK")
-                                              End Sub),
+              AvailabilityWithSales(),
               NothingTicked(),
               TickAllBut("HW-110"),
               SaveAs("InvAvl"))

@@ -6,17 +6,6 @@ Public Class LNDCOSTTests
         RunJob(Sub(main) main.MnuRptLandedCost.PerformClick(), answers)
     End Sub
 
-    ''' <summary>Ticks the list entries that start with one of the "+"-joined texts, then clicks OK.</summary>
-    Private Shared Function Tick(ByVal starts As String) As Action(Of Form)
-        Return Sub(f)
-                   Dim l = CType(f.Controls.Find("LstGroup", True)(0), CheckedListBox)
-                   For i = 0 To l.Items.Count - 1
-                       l.SetItemChecked(i, starts.Split("+"c).Any(Function(s) l.Items(i).ToString().StartsWith(s)))
-                   Next
-                   f.BeginInvoke(Sub() Click(f, "Exit_Renamed"))
-               End Sub
-    End Function
-
     ''' <summary>The workbook rows with each cell trimmed.</summary>
     Private Shared Function Rows(ByVal name As String) As List(Of String)
         Return SheetRows(name).Select(Function(r) String.Join("|", r.Split("|"c).Select(Function(c) c.Trim()))).ToList()

@@ -8,16 +8,17 @@ Public Class REORDERTests
         main.CmdSelect.PerformClick()
     End Sub
 
-    ''' <summary>Ticks the list entries that start with one of the "+"-joined texts, then clicks OK.</summary>
-    Private Shared Function Tick(ByVal starts As String) As Action(Of Form)
-        Return Sub(f)
-                   Dim l = CType(f.Controls.Find("LstGroup", True)(0), CheckedListBox)
-                   For i = 0 To l.Items.Count - 1
-                       l.SetItemChecked(i, starts.Split("+"c).Any(Function(s) l.Items(i).ToString().StartsWith(s)))
-                   Next
-                   f.BeginInvoke(Sub() Click(f, "Exit_Renamed"))
-               End Sub
-    End Function
+    ''' <summary>Chooses the active form in Preferences, then runs Inventory ReOrders and answers its dialogs.</summary>
+    Private Shared Sub RunActiveForm(ByVal ParamArray answers() As Answer)
+        RunJob(Sub(main)
+                   main.MnuPrefs.PerformClick()
+                   main.MnuRptReOrder.PerformClick()
+               End Sub,
+               {Dialog("Preferences", Sub(f)
+                                          CType(f, Preferences).OptInteractive.Checked = True
+                                          Click(f, "Exit_Renamed")
+                                      End Sub)}.Concat(answers).ToArray())
+    End Sub
 
     <Fact>
     Public Sub TheStaticFormFromTheGridGivesEachItemsSalesStockOrdersAndBills()
@@ -61,14 +62,7 @@ Public Class REORDERTests
     <Fact>
     Public Sub TheActiveFormChosenInPreferencesComputesTheReOrderForOneSupplier()
         ResetData()
-        RunJob(Sub(main)
-                main.MnuPrefs.PerformClick()
-                main.MnuRptReOrder.PerformClick()
-            End Sub,
-            Dialog("Preferences", Sub(f)
-                                      CType(f, Preferences).OptInteractive.Checked = True
-                                      Click(f, "Exit_Renamed")
-                                  End Sub),
+        RunActiveForm(
             Dialog("FilterReOrderSingle", Sub(f)
                                               CType(f, FilterReOrderSingle).ChkAllItems.Checked = True
                                               Click(f, "CmdOK")
@@ -112,14 +106,7 @@ Public Class REORDERTests
         Assert.Single(Split(File.ReadAllText(data), line).Skip(1))
         File.WriteAllText(data, File.ReadAllText(data).Replace(line, line.Replace(":10,", ":60,")))
         Dim offered As String() = Nothing
-        RunJob(Sub(main)
-                main.MnuPrefs.PerformClick()
-                main.MnuRptReOrder.PerformClick()
-            End Sub,
-            Dialog("Preferences", Sub(f)
-                                      CType(f, Preferences).OptInteractive.Checked = True
-                                      Click(f, "Exit_Renamed")
-                                  End Sub),
+        RunActiveForm(
             Dialog("FilterReOrderSingle", Sub(f) Click(f, "CmdOK")),
             Dialog("FilterTickBoxes", Tick("Kiwi")),
             Reply(DialogResult.Yes),

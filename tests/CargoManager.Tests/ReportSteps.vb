@@ -4,7 +4,7 @@ Imports System.Reflection
 Imports OfficeOpenXml
 
 ''' <summary>
-''' Answers shared by the report tests: the month range, the output file, the tick boxes, and the
+''' Answers shared by the report tests: the month range, the availability options, the output file, the tick boxes, and the
 ''' workbook's rows.
 ''' </summary>
 Public Module ReportSteps
@@ -65,6 +65,31 @@ Public Module ReportSteps
                                              t.LstGroup.SetItemChecked(t.LstGroup.Items.Cast(Of Object).ToList().FindIndex(Function(i) i.ToString().StartsWith(leftOut)), False)
                                              Click(f, "Exit_Renamed")
                                          End Sub)
+    End Function
+
+    ''' <summary>Ticks the list entries that start with one of the "+"-joined texts, then clicks OK.</summary>
+    Public Function Tick(ByVal starts As String) As Action(Of Form)
+        Return Sub(f)
+                   Dim l = CType(f.Controls.Find("LstGroup", True)(0), CheckedListBox)
+                   For i = 0 To l.Items.Count - 1
+                       l.SetItemChecked(i, starts.Split("+"c).Any(Function(s) l.Items(i).ToString().StartsWith(s)))
+                   Next
+                   f.BeginInvoke(Sub() Click(f, "Exit_Renamed"))
+               End Sub
+    End Function
+
+    ''' <summary>Answers FilterInvAvailability: sorted by item, every item, with sales, the first category and list, no months.</summary>
+    Public Function AvailabilityWithSales() As Answer
+        Return Dialog("FilterInvAvailability", Sub(f)
+                                                   Dim o = CType(f, FilterInvAvailability)
+                                                   o.OptSortItem.Checked = True
+                                                   o.OptShowAll.Checked = True
+                                                   o.ChkSales.Checked = True
+                                                   o.CmbCatgy.SelectedIndex = 0
+                                                   o.CmbList.SelectedIndex = 0
+                                                   o.NudMonths.Value = 0
+                                                   Click(f, "CmdOK")
+                                               End Sub)
     End Function
 
     ''' <summary>The rows of the saved workbook, each its cells joined by "|" (amounts as 0.00).</summary>
