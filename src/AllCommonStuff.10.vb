@@ -41,7 +41,7 @@ Partial Module AllCommonStuff
                 sX = sX & "Folder         " & OutputFilePath & vbCrLf & vbCrLf
                 iMsgR = MsgBox(sX, MsgBoxStyle.OkOnly, "Data File Created")
             End If
-            If OutputFileAction = "EXCEL" And SomethingPrinted Then
+            If OutputFileAction = "EXCEL" And SomethingPrinted And iRslt Then
                 If Not LeaveExcelClosed Then
                     ' CloseOutputFile quit the earlier instance, so a new Excel instance opens the
                     ' saved file for the user.
@@ -51,7 +51,7 @@ Partial Module AllCommonStuff
                     XLAPP.Visible = True
                 End If
             End If
-            If OutputFileAction = "PDF" And SomethingPrinted Then
+            If OutputFileAction = "PDF" And SomethingPrinted And iRslt Then
                 If Not LeaveExcelClosed Then
                     Process.Start(OutputFilePath & OutputFileName)
                 End If
@@ -68,8 +68,8 @@ QuickEnd:
         Dim ObjWB As Microsoft.Office.Interop.Excel.Workbook
         ObjWB = XLWB
         iRslt = 0
-        ' Drops everything from the first dot, so "Report.v2.xlsx" becomes "Report".
-        N = InStr(OutputFileName, ".")
+        ' Drops everything from the last dot, so "Report.v2.xlsx" becomes "Report.v2".
+        N = InStrRev(OutputFileName, ".")
         If N > 0 Then OutputFileName = Left(OutputFileName, N - 1)
         If Excel2003 Then OutputFileExtension = ".XLS" Else OutputFileExtension = ".XLSX"
         ExcelExtension = OutputFileExtension
@@ -132,6 +132,26 @@ BumPFileSave:
         sHdg = "Saving Excel file"
         iMsgR = MsgBox(sTxt, MsgBoxStyle.OkOnly, sHdg)
         ExcelFile = 0
+        If ExcelNotVisible Then QuitExcelAfterFailedSave(XLAPP, XLWB, XLWS)
+    End Sub
+
+    Private Sub QuitExcelAfterFailedSave(ByRef XLAPP As Object, ByRef XLWB As Object, ByRef XLWS As Object)
+        Try
+            If XLWB IsNot Nothing Then XLWB.Close(False)
+        Catch
+        End Try
+        Try
+            If XLAPP IsNot Nothing Then
+                XLAPP.Quit()
+                ReleaseExcelObject(XLAPP)
+            End If
+        Catch
+        End Try
+        XLWS = Nothing
+        XLWS2 = Nothing
+        XLWB = Nothing
+        XLAPP = Nothing
+        ExcelFileOpen = 0
     End Sub
 
     ''' <summary>
