@@ -460,9 +460,10 @@ Partial Module AllCommonStuff
                 PrintNewLabelSettingLines()
                 FileClose(1)
             Catch e As Exception
+                FileClose(1)
                 sX = "Unable to create a file SK2LabelSettings in folder C:\ProgramData" + vbCrLf
                 sX = sX + "   Please check that the folder is write enabled - Permissions = Full Control "
-                ' MsgBox returns 1 for OK, which carries on to load the file. Cancel leaves
+                ' MsgBox returns 1 for OK, which carries on with the default settings. Cancel leaves
                 ' LabelFileOpen and LabelFormat as they were.
                 iMsgR = MsgBox(sX, vbOKCancel, "Program Data folder")
                 If iMsgR = 1 Then
@@ -476,9 +477,11 @@ Partial Module AllCommonStuff
         ' file's lines are read.
         InitialiseLabelSettings()
 
-        FileOpen(1, FixPath(ProgramDataFolder) + "LabelSettings1.Txt", OpenMode.Input)
-        ReadLabelSettingLines()
-        FileClose(1)
+        If My.Computer.FileSystem.FileExists(ProgramDataFolder + "\LabelSettings1.Txt") Then
+            FileOpen(1, FixPath(ProgramDataFolder) + "LabelSettings1.Txt", OpenMode.Input)
+            ReadLabelSettingLines()
+            FileClose(1)
+        End If
 
         ' Set only after the whole read completes, so LabelFileOpen names the last of the four
         ' files loaded, 1 to 4.
@@ -497,6 +500,7 @@ Partial Module AllCommonStuff
                 PrintNewLabelSettingLines()
                 FileClose(1)
             Catch e As Exception
+                FileClose(1)
                 sX = "Unable to create a file SK2LabelSettings in folder C:\ProgramData" + vbCrLf
                 sX = sX + "   Please check that the folder is write enabled - Permissions = Full Control "
                 iMsgR = MsgBox(sX, vbOKCancel, "Program Data folder")
@@ -510,9 +514,11 @@ Partial Module AllCommonStuff
 
         InitialiseLabelSettings()
 
-        FileOpen(1, FixPath(ProgramDataFolder) + "LabelSettings2.Txt", OpenMode.Input)
-        ReadLabelSettingLines()
-        FileClose(1)
+        If My.Computer.FileSystem.FileExists(ProgramDataFolder + "\LabelSettings2.Txt") Then
+            FileOpen(1, FixPath(ProgramDataFolder) + "LabelSettings2.Txt", OpenMode.Input)
+            ReadLabelSettingLines()
+            FileClose(1)
+        End If
 
         LabelFileOpen = 2
         LabelFormat = 2
@@ -529,6 +535,7 @@ Partial Module AllCommonStuff
                 PrintNewLabelSettingLines()
                 FileClose(1)
             Catch e As Exception
+                FileClose(1)
                 sX = "Unable to create a file SK2LabelSettings in folder C:\ProgramData" + vbCrLf
                 sX = sX + "   Please check that the folder is write enabled - Permissions = Full Control "
                 iMsgR = MsgBox(sX, vbOKCancel, "Program Data folder")
@@ -542,9 +549,11 @@ Partial Module AllCommonStuff
 
         InitialiseLabelSettings()
 
-        FileOpen(1, FixPath(ProgramDataFolder) + "LabelSettings3.Txt", OpenMode.Input)
-        ReadLabelSettingLines()
-        FileClose(1)
+        If My.Computer.FileSystem.FileExists(ProgramDataFolder + "\LabelSettings3.Txt") Then
+            FileOpen(1, FixPath(ProgramDataFolder) + "LabelSettings3.Txt", OpenMode.Input)
+            ReadLabelSettingLines()
+            FileClose(1)
+        End If
 
         LabelFileOpen = 3
         LabelFormat = 3
@@ -557,10 +566,11 @@ Partial Module AllCommonStuff
 
             Try
                 FileOpen(1, FixPath(ProgramDataFolder) + "LabelSettings4.Txt", OpenMode.Output)
-                LabelFormat = 3
+                LabelFormat = 4
                 PrintNewLabelSettingLines()
                 FileClose(1)
             Catch e As Exception
+                FileClose(1)
                 sX = "Unable to create a file SK2LabelSettings in folder C:\ProgramData" + vbCrLf
                 sX = sX + "   Please check that the folder is write enabled - Permissions = Full Control "
                 iMsgR = MsgBox(sX, vbOKCancel, "Program Data folder")
@@ -574,9 +584,11 @@ Partial Module AllCommonStuff
 
         InitialiseLabelSettings()
 
-        FileOpen(1, FixPath(ProgramDataFolder) + "LabelSettings4.Txt", OpenMode.Input)
-        ReadLabelSettingLines()
-        FileClose(1)
+        If My.Computer.FileSystem.FileExists(ProgramDataFolder + "\LabelSettings4.Txt") Then
+            FileOpen(1, FixPath(ProgramDataFolder) + "LabelSettings4.Txt", OpenMode.Input)
+            ReadLabelSettingLines()
+            FileClose(1)
+        End If
 
         LabelFileOpen = 4
         LabelFormat = 4
