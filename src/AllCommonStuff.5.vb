@@ -458,7 +458,10 @@ FileError:
             CrtLetter = Mid(sDataRec, J, 1)
             ' A comma splits fields only outside a dollar amount and outside quoted text. For
             ' example "$1,234.50",x gives $1234.50 and x, because the $ holds back commas until
-            ' the "." is reached.
+            ' the "." is reached or a comma is not followed by exactly three digits.
+            If CrtLetter = "," And HasDollar Then
+                If Not (Mid(sDataRec, J + 1, 3) Like "###") Or Mid(sDataRec, J + 4, 1) Like "#" Then HasDollar = 0
+            End If
             If CrtLetter = "," And Not HasDollar And Not NonAlpha Then
                 If N < iNbrItems Then
                     N = N + 1
