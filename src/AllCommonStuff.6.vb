@@ -16,7 +16,7 @@ Partial Module AllCommonStuff
             M = CShort(Mid(XX, 1, 2))
         End If
         ' With DMY, "14/03/2024 9:05:00 AM" gives M = 3, sDate = Mths(3) & "14" and sTime = "905".
-        sDate = Mths(M) & Mid(XX, 1, 2)
+        sDate = Mths(M) & Mid(XX, If(WinDateFormat = "DMY", 1, 4), 2)
         sPos1 = InStr(XX, " ")   ' End of Date
         sPos2 = InStr(XX, ":")   ' End of Time (hour)
         ' A gap of 3 between the space and the first colon means a two-digit hour; otherwise the
@@ -129,7 +129,10 @@ Partial Module AllCommonStuff
         If InStr(UCase(NewOutName), "CSV") <> 0 Then
             Main_Form.CDLSave.FilterIndex = 2
         End If
-        Main_Form.CDLSave.ShowDialog()
+        If Main_Form.CDLSave.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then
+            iRslt = 0
+            Exit Sub
+        End If
 
         NewName = Main_Form.CDLSave.FileName
         For SlashPos = Len(NewName) To 1 Step -1
@@ -292,7 +295,7 @@ L0:
         If sFromDate = "" Or sToDate = "" Then Exit Sub
         'If got values convert to num
 
-        If RptNo <> "BFTRD" And RptNo <> "BGTFC" And RptNo <> "BGTCOMP" And RptNo <> "PLWLY" Then   ' FX reports, BGT forecast and last two years all need so processing here
+        If RptNo <> "BFTRD" And RptNo <> "BGTFC" And RptNo <> "BGTFCAST" And RptNo <> "BGTCOMP" And RptNo <> "PLWLY" Then   ' FX reports, BGT forecast and last two years all need so processing here
             FMth = Val(sFromDate)
             LMth = Val(sToDate)
             N1 = FirstMonth  ' Could be 1 or Last Mth + 1 to make ytd
@@ -485,7 +488,7 @@ L0:
         iPoint = InStr(FmtStr, ".")
         K = N - iPoint
         ' Without a point, InStr gives 0 and K equals the length, so "12" becomes "12.00" for 2
-        ' places; with one decimal digit a zero is added only for 2 places.
+        ' places; with fewer decimal digits than places, zeros are added up to the count of places.
         Select Case K
             Case N
                 If iPlaces = 3 Then FmtStr = FmtStr & ".000"
@@ -493,6 +496,9 @@ L0:
                 If iPlaces = 1 Then FmtStr = FmtStr & ".0"
             Case 1
                 If iPlaces = 2 Then FmtStr = FmtStr & "0"
+                If iPlaces = 3 Then FmtStr = FmtStr & "00"
+            Case 2
+                If iPlaces = 3 Then FmtStr = FmtStr & "0"
 
         End Select
     End Sub
