@@ -243,7 +243,10 @@ Partial Module AllCommonStuff
         Next I
 
         If Not BadDate Then
-            sX = Format(sX, "mm/dd/yyyy")
+            Dim dUS As Date
+            If Date.TryParseExact(sX, New String() {"M/d/yyyy", "M/d/yy"}, Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, dUS) Then
+                sX = dUS.ToString("MM/dd/yyyy", Globalization.CultureInfo.InvariantCulture)
+            End If
         Else
             sX = "Error in Date" & vbCrLf
             sX = sX & vbCrLf & "The format should be mm/dd/yyyy" & vbCrLf
@@ -332,7 +335,8 @@ Partial Module AllCommonStuff
             sChr = UCase(Mid(sX, J, 1))
             If (Asc(sChr) < Asc("A") Or Asc(sChr) > Asc("Z")) And sChr <> " " Then
             Else
-                sRslt = Mid(sX, J, 1)
+                sRslt = Mid(sX, J)
+                Exit For
             End If
         Next J
 
@@ -348,7 +352,7 @@ Partial Module AllCommonStuff
             If Asc(sChr) >= 32 And Asc(sChr) <= 126 Then
                 sX1 = sX1 & sChr
             Else
-                Exit For
+                ' Unwanted characters are skipped
             End If
         Next I
 
