@@ -38,7 +38,7 @@ Partial Module AllCommonStuff
 
     ''' <summary>
     ''' Takes one off the leading four-digit year and keeps the rest, so "2024-07-01" becomes
-    ''' "2023-07-01".
+    ''' "2023-07-01". A date of February 29 becomes February 28 when last year has no such day.
     ''' </summary>
     Public Sub SetLastYearDates(ByRef sAPIFromDate As String, ByRef sAPIToDate As String)
 
@@ -46,11 +46,13 @@ Partial Module AllCommonStuff
         N = CInt(Val(sX))
         N = N - 1
         sAPIFromDate = CStr(N) & Mid(sAPIFromDate, 5)
+        If Mid(sAPIFromDate, 6, 5) = "02-29" And Not Date.IsLeapYear(N) Then Mid(sAPIFromDate, 9, 2) = "28"
 
         sX = Left(sAPIToDate, 4)
         N = CInt(Val(sX))
         N = N - 1
         sAPIToDate = CStr(N) & Mid(sAPIToDate, 5)
+        If Mid(sAPIToDate, 6, 5) = "02-29" And Not Date.IsLeapYear(N) Then Mid(sAPIToDate, 9, 2) = "28"
 
     End Sub
 
