@@ -189,10 +189,12 @@ PROC_ERR:
 
         ' The API driver matches on account code. Otherwise the match is on account ID.
         If APIDriver Then
-            ' A binary search is only used when the accounts were loaded in sorted order.
+            ' A binary search is tried first when the accounts were loaded by ID. The scan below
+            ' finds any code that it misses.
             If AccountsLoadedByID Then
                 AcSub = BinarySearch(DataTransfer.AcCode, sCrtAcCode, TotAcSub)
-            Else
+            End If
+            If AcSub <= 0 Then
                 For I = 1 To TotAcSub
                     If DataTransfer.AcCode(I) = sCrtAcCode Then
                         AcSub = I
