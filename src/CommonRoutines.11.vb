@@ -14,9 +14,9 @@ Partial Module CommonRoutines
             If sX <> "" Then
                 N = 0
                 For J = 1 To TotListSub
-                    ' Duplicates are matched on text alone, not list number, so text already
-                    ' present in any item list is not added again.
-                    If CustomListType(J) = "I" And CustomListText(J) = sX Then
+                    ' Duplicates are matched on text and list number, so text already
+                    ' present in the same item list is not added again.
+                    If CustomListType(J) = "I" And CustomListNbr(J) = I And CustomListText(J) = sX Then
                         N = J : Exit For
                     End If
                 Next J
@@ -157,6 +157,7 @@ Partial Module CommonRoutines
                 For Each APIRec In PgCollRetreived.Items
                     APIMaxColl.Add(APIRec)
                 Next
+                If SalesBySource Then Exit Do
 
             Catch ex As Exception
                 Okay = False : sX = "Error when reading Item Sales Invoices - " & vbNewLine & SelreliaExceptionInterpreter.InterpretMYOBException(ex)
