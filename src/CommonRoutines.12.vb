@@ -45,6 +45,7 @@ Partial Module CommonRoutines
                 For Each ItemOrderItem In itemOrderCollection.Items
                     ColItemOrders.Add(ItemOrderItem)
                 Next
+                If SalesBySource Then Exit Do
 
             Catch ex As Exception
                 Okay = False
@@ -76,6 +77,8 @@ Partial Module CommonRoutines
             End Try
 
         Loop
+
+        If ColItemOrders.Count = 0 Then ReadingDBase.Close()
 
         For Each ItemOrderItem In ColItemOrders
             ' On the first order, the request dialog closes and the progress bar is sized to the
