@@ -149,6 +149,7 @@ Partial Module CommonRoutines
 
             Try
                 sCrtForeignCode = invoice.ForeignCurrency.Code
+                XExchRate = invoice.CurrencyExchangeRate.GetValueOrDefault()
                 TotForeignV = CDec(invoice.TotalAmountForeign.Value)
                 Try
                     XTotalTaxForeign = CDec(invoice.TotalTaxForeign.Value)
