@@ -214,6 +214,7 @@ Partial Module CommonRoutines
                         Next
                     Catch ex As Exception
                         sCrtJobCode = ""
+                        JobSub = 0
                     End Try
 
 
@@ -231,7 +232,7 @@ Partial Module CommonRoutines
 
                     ' ************* use the order line description as the memo if there is one, otherwise keep the journal memo
                     sXDescr = myItemOrder.Lines(LineNbr).Description
-                    If sXDescr <> "" Then sXMemo = sXDescr
+                    If sXDescr <> "" Then sXMemo = sXDescr Else sXMemo = myItemOrder.JournalMemo
 
                     Try
                         sCrtTaxCode = myItemOrder.Lines(LineNbr).TaxCode.Code
@@ -257,7 +258,8 @@ Partial Module CommonRoutines
                     Roundup(TrnInclAmt, 2)
                     Roundup(TrnExclAmt, 2)
                     ForeignCOS = 0
-                    ForeignLineTotal = ForeignLineTotal
+                    ForeignLineTotal = TrnTotal
+                    ForeignUnitPrice = myItemOrder.Lines(LineNbr).UnitPrice
                     If myItemOrder.IsTaxInclusive Then
                         ForeignInclAmt = ForeignLineTotal
                         ForeignExclAmt = CDbl(ForeignLineTotal) / (100 + XTaxRate) * 100
