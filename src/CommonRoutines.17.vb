@@ -54,7 +54,7 @@ Partial Module CommonRoutines
 
             Catch ex As Exception
                 ReadingDBase.Close()
-                sX = "No Item Invoices found"
+                sX = "Error reading Item Invoices: " & ex.Message
                 iMsgR = MsgBox(sX)
                 Okay = False
                 Exit Sub
@@ -181,6 +181,7 @@ Partial Module CommonRoutines
                     Next
                 Catch exx As Exception
                     sCrtJobCode = ""
+                    JobSub = 0
                 End Try
 
                 If RptNo = "JBTRN" And (sCrtJobCode = "" Or JobSub = 0) Then GoTo NextLine
@@ -192,9 +193,8 @@ Partial Module CommonRoutines
                 End Try
 
                 sXDescr = ItemInvoice.Lines(LineNbr).Description
-                ' A line description replaces the memo. Later lines with no description keep the
-                ' earlier line's text, not the journal memo.
-                If sXDescr <> "" Then sXMemo = sXDescr
+                ' A line description replaces the memo; a line with none takes the journal memo.
+                If sXDescr <> "" Then sXMemo = sXDescr Else sXMemo = ItemInvoice.JournalMemo
 
                 Try
                     sCrtTaxCode = ItemInvoice.Lines(LineNbr).TaxCode.Code
@@ -221,14 +221,15 @@ Partial Module CommonRoutines
                 XPrice = ItemInvoice.Lines(LineNbr).UnitPrice
 
                 ForeignCOS = 0D
-                ForeignLineTotal = ForeignLineTotal
+                ForeignLineTotal = TrnTotal
                 If ItemInvoice.IsTaxInclusive Then
                     ForeignInclAmt = ForeignLineTotal
                     ForeignExclAmt = ForeignLineTotal / (100 + XTaxRate) * 100
-                    ForeignUnitPrice = ForeignUnitPrice / (100 + XTaxRate) * 100
+                    ForeignUnitPrice = XPrice / (100 + XTaxRate) * 100
                 Else
                     ForeignInclAmt = ForeignLineTotal * (100 + XTaxRate) / 100
                     ForeignExclAmt = ForeignLineTotal
+                    ForeignUnitPrice = XPrice
                 End If
                 Roundup(ForeignInclAmt, 2)
                 Roundup(ForeignExclAmt, 2)
