@@ -110,7 +110,7 @@ Partial Module CommonRoutines
                 Catch ex As Exception : AcSub = 0
                 End Try
                 sXDescr = Sale.Lines(LineNbr).Description
-                If sXDescr <> "" Then sXMemo = sXDescr
+                If sXDescr <> "" Then sXMemo = sXDescr Else sXMemo = Sale.JournalMemo
                 ' A line without a tax code is treated as 0%, so its inclusive and exclusive
                 ' amounts are equal.
                 Try : sCrtTaxCode = Sale.Lines(LineNbr).TaxCode.Code : GetTaxRate(sCrtTaxCode, XTaxRate, TrnTaxCode)
@@ -124,11 +124,11 @@ Partial Module CommonRoutines
                 Else : TrnInclAmt = CDec(TrnTotal * (100 + XTaxRate) / 100) : TrnExclAmt = TrnTotal
                 End If
                 Roundup(TrnInclAmt, 2) : Roundup(TrnExclAmt, 2)
-                ForeignCOS = 0 : ForeignLineTotal = ForeignLineTotal
+                ForeignCOS = 0 : ForeignLineTotal = TrnTotal
                 If Sale.IsTaxInclusive Then
                     ForeignInclAmt = ForeignLineTotal : ForeignExclAmt = CDec(ForeignLineTotal / (100 + XTaxRate) * 100)
-                    ForeignUnitPrice = CDec(ForeignUnitPrice / (100 + XTaxRate) * 100)
-                Else : ForeignInclAmt = CDec(ForeignLineTotal * (100 + XTaxRate) / 100) : ForeignExclAmt = ForeignLineTotal
+                    ForeignUnitPrice = CDec(ForeignLineTotal / (100 + XTaxRate) * 100)
+                Else : ForeignInclAmt = CDec(ForeignLineTotal * (100 + XTaxRate) / 100) : ForeignExclAmt = ForeignLineTotal : ForeignUnitPrice = ForeignLineTotal
                 End If
                 Roundup(ForeignInclAmt, 2) : Roundup(ForeignExclAmt, 2)
                 ForeignGST = ForeignInclAmt - ForeignExclAmt
