@@ -120,6 +120,11 @@ Partial Module CommonRoutines
             Try
                 sCrtForeignCode = aCrd.ForeignCurrency.Code
                 Try
+                    XExchRate = aCrd.CurrencyExchangeRate.Value     ' bill exchange rate
+                Catch ex As Exception
+                    XExchRate = 0
+                End Try
+                Try
                     TotForeignV = aCrd.TotalAmountForeign.Value        ' incl Tax & Freight
                 Catch ex As Exception
                     TotForeignV = 0
@@ -268,12 +273,12 @@ BypassCrd:
                 sPrmDate = sTrnDate                         ' in case no promised date
             End Try
             sX = sPrmDate
-            FlipDateNZ(sX)                              ' convert date from dd/mm/yyyy to yyyymmdd
+            FlipDateNZ(sX)                              ' convert date from dd/mm/yyyy to yymmdd
             sPrmDateFlipped = sX
 
             ' sDateFlipped is used for month of data plus last year exclusive option
             sXDate = sTrnDate
-            sDateFlipped = sXDate                           ' convert date from dd/mm/yyyy to yyyymmdd
+            sDateFlipped = sXDate                           ' convert date from dd/mm/yyyy to yymmdd
             FlipDateNZ(sDateFlipped)
 
             For LineNbr = 0 To aIOV.Lines.Count - 1

@@ -51,6 +51,7 @@ Namespace MYOB.AccountRight.SDK.Contracts.Version2.Purchase
         Public Property TotalTaxForeign As Decimal?
         Public Property TotalAmount As Decimal
         Public Property TotalAmountForeign As Decimal?
+        Public Property CurrencyExchangeRate As Decimal?
         Public Property LastPaymentDate As Date?
     End Class
 
