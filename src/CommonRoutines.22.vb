@@ -183,15 +183,6 @@ Skip_Add:
     End Sub
     '----------------------------------------------- Read Item Price Matrix -------------------------------------------------
     Public Sub ReadItemPriceMatrix()
-        ' The first index runs 1 to 5 for the price breaks. Index 0 is never filled.
-        ReDim ItemPriceItemCode(TotItemSub)
-        ReDim ItemPriceQtyOver(5, TotItemSub)
-        ReDim ItemPriceLevelA(5, TotItemSub)
-        ReDim ItemPriceLevelB(5, TotItemSub)
-        ReDim ItemPriceLevelC(5, TotItemSub)
-        ReDim ItemPriceLevelD(5, TotItemSub)
-        ReDim ItemPriceLevelE(5, TotItemSub)
-        ReDim ItemPriceLevelF(5, TotItemSub)
         If Not FullItemsHaveBeenRead Then
             NoProgressBar = True
             InventoryOnly = False
@@ -202,6 +193,15 @@ Skip_Add:
                 If Not Okay Or EscapeKeyPressed Or ExitOkay = False Then Exit Sub
             End If
         End If
+        ' The first index runs 1 to 5 for the price breaks. Index 0 is never filled.
+        ReDim ItemPriceItemCode(TotItemSub)
+        ReDim ItemPriceQtyOver(5, TotItemSub)
+        ReDim ItemPriceLevelA(5, TotItemSub)
+        ReDim ItemPriceLevelB(5, TotItemSub)
+        ReDim ItemPriceLevelC(5, TotItemSub)
+        ReDim ItemPriceLevelD(5, TotItemSub)
+        ReDim ItemPriceLevelE(5, TotItemSub)
+        ReDim ItemPriceLevelF(5, TotItemSub)
         RecCount = 0
         Dim Request As PagedCollection(Of ItemPriceMatrix)
         Dim Service As New ItemPriceMatrixService(APIConfig, Nothing, APITokens)
