@@ -90,6 +90,9 @@ Partial Module CommonRoutines
         End If
 
         If FileOkay Then
+            Try
+            XLWS = Nothing
+            XLWB = Nothing
             XLApp = New Excel.Application
 
             XLWB = XLApp.Workbooks.Open(ShippingPath & ShippingFile)
@@ -117,12 +120,13 @@ Partial Module CommonRoutines
 
                 If Started Then
 
-                    ' A row with no type, shipment or order number is skipped. MissLine is never
-                    ' reset, so three such rows in total, not only three in a row, end the read.
+                    ' A row with no type, shipment or order number is skipped. Three such rows
+                    ' in a row end the read.
                     If ExcelField(ShipRecordTypeCol) = "" And ExcelField(ShipShipmentNoCol) = "" And ExcelField(ShipOrderNoCol) = "" Then
                         MissLine = MissLine + 1
                         GoTo MissingLine
                     End If
+                    MissLine = 0
 
                     ' An order number with no type makes the row an ORDER. Every other blank field
                     ' becomes "Unknown", which is why the shipment number check below also tests
@@ -313,6 +317,23 @@ MissingLine:
                 ' the bar's maximum.
                 Application.DoEvents()
             Next
+            Catch
+                If XLWS IsNot Nothing Then
+                    ReleaseExcelObject(XLWS)
+                    XLWS = Nothing
+                End If
+                If XLWB IsNot Nothing Then
+                    XLWB.Close()
+                    ReleaseExcelObject(XLWB)
+                    XLWB = Nothing
+                End If
+                If XLApp IsNot Nothing Then
+                    XLApp.Quit()
+                    ReleaseExcelObject(XLApp)
+                    XLApp = Nothing
+                End If
+                Throw
+            End Try
         End If
 
         If FileOkay Then
