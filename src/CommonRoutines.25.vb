@@ -55,6 +55,9 @@ Partial Module CommonRoutines
         If FileOkay = False Then GoTo SkipRead
 
 
+        Try
+        XLWS = Nothing
+        XLWB = Nothing
         XLAPP = New Microsoft.Office.Interop.Excel.Application
         XLWB = XLAPP.Workbooks.Open(ShippingPath & ShippingFile)
         XLWS = XLWB.Worksheets(SheetNbr)
@@ -150,6 +153,21 @@ Partial Module CommonRoutines
             If UCase(ExcelField(4)) = "INVOICE AMOUNT" Then sInvoiceAmount = ExcelField(5)
             If UCase(ExcelField(4)) = "LAST CHANGE" Then sLastChange = ExcelField(5)
         Next
+        Catch
+            If XLWS IsNot Nothing Then ReleaseExcelObject(XLWS)
+            XLWS = Nothing
+            If XLWB IsNot Nothing Then
+                XLWB.Close()
+                ReleaseExcelObject(XLWB)
+            End If
+            XLWB = Nothing
+            If XLAPP IsNot Nothing Then
+                XLAPP.Quit()
+                ReleaseExcelObject(XLAPP)
+            End If
+            XLAPP = Nothing
+            Throw
+        End Try
 
 SkipRead:
 
