@@ -219,7 +219,7 @@ Partial Module CommonRoutines
             Catch ex As Exception
                 sCrtField3 = ""
             End Try
-            If Not cust.Addresses Is Nothing Then
+            If Not cust.Addresses Is Nothing AndAlso Not cust.Addresses.ElementAtOrDefault(0) Is Nothing Then
                 sCrtPhone1 = cust.Addresses.ElementAtOrDefault(0).Phone1
                 sCrtFax1 = cust.Addresses.ElementAtOrDefault(0).Fax
                 sCrtCity = cust.Addresses.ElementAtOrDefault(0).City
@@ -352,6 +352,7 @@ NextCard:
         If CustomListsRead Then Exit Sub
         Dim sLast As String = ""
         Dim z As String = ""
+        Dim sRequestedTypes As String = sListType
 
         If (AllEntries Or InStr(sListType, "C")) And Not CustomListsCustomerLoaded Then
             sListType = "C"
@@ -361,13 +362,13 @@ NextCard:
 
         '   Supplier custom lists may be excluded if sale on supplier lists incorrectly stored
 
-        If (AllEntries Or InStr(sListType, "S")) And Not CustomListsSupplierLoaded And Not ExcludeSupplierCustomList Then
+        If (AllEntries Or InStr(sRequestedTypes, "S")) And Not CustomListsSupplierLoaded And Not ExcludeSupplierCustomList Then
             sListType = "S"
             BuildAPISupplierCustomLists(sListType, TotListSub, MaxListSub)
             If EscapeKeyPressed Then Exit Sub
         End If
 
-        If (AllEntries Or InStr(sListType, "I")) And Not CustomListsItemLoaded Then
+        If (AllEntries Or InStr(sRequestedTypes, "I")) And Not CustomListsItemLoaded Then
             sListType = "I"
             BuildAPIItemCustomLists(sListType, TotListSub, MaxListSub)
             If EscapeKeyPressed Then Exit Sub
