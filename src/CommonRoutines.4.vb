@@ -210,9 +210,12 @@ Partial Module CommonRoutines
         Catch ex As Exception
             ' Any failure while paging abandons every page already read and marks the run as
             ' failed through Okay.
+            ReadingDBase.Close()
+            sX = "Error while reading Customers: " & vbCrLf
             If sListType = "C" Then
-                sX = "No Customers found"
+                sX = "No Customers found" & vbCrLf
             End If
+            sX += SelreliaExceptionInterpreter.InterpretMYOBException(ex)
             iMsgR = MsgBox(sX)
             Okay = False
             Exit Sub
