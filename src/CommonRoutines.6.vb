@@ -94,6 +94,9 @@ Partial Module CommonRoutines
 
             Else
                 ' Company cards use the company name instead.
+                sCrtCardID = ""
+                sCrtFirstName = ""
+                sCrtLastName = ""
                 sCrtName = EmplCard.CompanyName
             End If
             ' An unset custom list or field throws when read and is stored as an empty string.
@@ -279,7 +282,7 @@ Partial Module CommonRoutines
                 ReDim Preserve DataTransfer.JobFlag(MaxJobSub)
                 ReDim Preserve DataTransfer.JobStatus(MaxJobSub)
             End If
-            DataTransfer.JobUID(TotJobSub) = ""
+            DataTransfer.JobUID(TotJobSub) = XJobUID
             DataTransfer.JobCustomerUID(TotJobSub) = ""
             DataTransfer.JobParentUID(TotJobSub) = ""
             CustSub = 0
