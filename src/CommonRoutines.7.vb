@@ -282,7 +282,11 @@ Partial Module CommonRoutines
                 Catch ex As Exception
                 End Try
 
-                sCrtNotes = thisCustomer.Notes.ToString
+                sCrtNotes = ""
+                Try
+                    sCrtNotes = thisCustomer.Notes.ToString
+                Catch ex As Exception
+                End Try
 
                 Dt_UpdateMainCards(sCrtIdent, sCrtName, sCrtLastName, sCrtFirstName, sCrtUID, sX0, XList1ID, XList2ID, XList3ID, sCrtField1, sCrtField2, sCrtField3,
                                TotMainCrdSub, MaxMainCrdSub, K)
