@@ -22,9 +22,9 @@ Partial Module CommonRoutines
 
             N = 0
             For J = 1 To TotListSub
-                ' Matching checks only type "C" and the text, not the list number, so a value held
-                ' under any of the three lists counts as found and is not added again.
-                If CustomListType(J) = "C" And CustomListText(J) = sX Then
+                ' Matching checks type "C", the text and the list number, so a value counts as
+                ' found only when it is already held under this same list.
+                If CustomListType(J) = "C" And CustomListText(J) = sX And CustomListNbr(J) = I Then
                     N = J
                     Exit For
                 End If
