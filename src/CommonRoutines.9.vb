@@ -160,6 +160,10 @@ Partial Module CommonRoutines
             End Try
         Loop
 
+        If MItemsTmp.Count = 0 And NoProgressBar = False Then
+            ReadingDBase.Close()
+        End If
+
         ' All pages are fetched before any item is processed, so the progress bar can use the full
         ' count as its maximum.
         For Each MyItem In MItemsTmp
