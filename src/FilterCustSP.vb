@@ -47,7 +47,7 @@ Public Class FilterCustSP
             If I = 1 Then CmdSP.Items.Add(New CLstItem(" All Salespersons", 0))
             CmdSP.Items.Add(New CLstItem(EmplName(I), I))
         Next
-        CmdSP.Text = CmdSP.Items(0).ToString
+        If CmdSP.Items.Count > 0 Then CmdSP.Text = CmdSP.Items(0).ToString
 
         FillLists()
         OptNone.Checked = True
