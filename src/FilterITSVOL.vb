@@ -131,7 +131,7 @@ Public Class FilterITSVOL
         VolumeFieldNbr = CmbField.SelectedIndex + 1
         ' With nothing chosen the index is -1, giving 0. The first entry gives 1 and "Custom Field
         ' 3" gives 6.
-        If VolumeFieldNbr < 1 Or VolumeFieldNbr > 6 Then N = MsgBox("Please select a valid Conversion field")
+        If VolumeFieldNbr < 1 Or VolumeFieldNbr > 6 Then N = MsgBox("Please select a valid Conversion field") : Exit Sub
         UnitDefinition = TxtUOM.Text
         If (UnitDefinition = "") Then
             N = MsgBox("Please select a Volume Definition")
@@ -172,9 +172,9 @@ Public Class FilterITSVOL
         End If
 
         ' This runs after the main sort is set, so the item number default replaces the item name
-        ' choice that OptSortItem_CheckedChanged makes.
+        ' choice that OptSortItem_CheckedChanged makes, unless a name sort was saved.
         SrtItemCode.Checked = True
-        If (SortbyItemName = True) Then SrtName.Checked = True
+        If (SortbyItemName = True Or SortbyCustomerName = "True") Then SrtName.Checked = True
         If (SortbySales = True) Then SrtSales.Checked = True
         If (SortbyVolume = True) Then SrtVolume.Checked = True
         If (SortByState = True) Then SrtState.Checked = True
@@ -254,6 +254,7 @@ Public Class FilterITSVOL
     End Sub
 
     Private Sub OptSortItem_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles OptSortItem.CheckedChanged
+        If Not OptSortItem.Checked Then Exit Sub
         SrtName.Text() = "Sort by Item Name"
         ' State sorting and one line per customer apply only to customer sorting.
         ChkOneLine.Enabled = False
