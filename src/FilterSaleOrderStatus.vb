@@ -26,10 +26,15 @@ Public Class FilterSaleOrderStatus
     End Sub
 
     Private Sub Exit_Renamed_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Exit_Renamed.Click
-        sItem = CmbLocn.Items(CmbLocn.SelectedIndex)
-        LocnSub = sItem.ItemID
+        If CmbLocn.SelectedIndex < 0 Then
+            LocnSub = 0
+        Else
+            sItem = CmbLocn.Items(CmbLocn.SelectedIndex)
+            LocnSub = sItem.ItemID
+        End If
         If LocnSub = 0 Then
             SelectedLocnCode = ""
+            SelectedLocnSub = 0
         Else
             SelectedLocnCode = Locn_Code(LocnSub)
             SelectedLocnSub = LocnSub
