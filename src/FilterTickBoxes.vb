@@ -83,6 +83,7 @@ Friend Class FilterTickBoxes
         Next
         ' With nothing ticked the dialog stays open, so the user must tick an entry or Cancel.
         If AllCommonStuff.NbrSelected = 0 Then
+            AllCommonStuff.ExitOkay = False
             AllCommonStuff.iMsgR = MsgBox("Please select an entry or Cancel", MsgBoxStyle.Information, Nothing)
             Exit Sub
         End If
@@ -96,6 +97,7 @@ Friend Class FilterTickBoxes
     ''' Counts entries the caller ticked before showing the form, so the label matches them.
     ''' </summary>
     Sub FilterTickBoxes_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
+        AllCommonStuff.ExitOkay = False
         ChkNewPage.CheckState = System.Windows.Forms.CheckState.Unchecked
         AllCommonStuff.N = 0
         For AllCommonStuff.I = 0 To LstGroup.Items.Count - 1
@@ -143,6 +145,7 @@ Friend Class FilterTickBoxes
                     LstGroup.SetItemChecked(AllCommonStuff.iSub, True)
                 End If
             Next
+            LstGroup_SelectedIndexChanged(LstGroup, System.EventArgs.Empty)
         End If
     End Sub
 End Class
