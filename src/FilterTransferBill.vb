@@ -41,6 +41,7 @@ Public Class FilterTransferBill
             OptCatgy.Checked = False
             OptCatgy.Enabled = False
             UseCategories = 0
+            UseLocations = True
         End If
 
         If UseCategories = 0 And UseLocations = 0 Then
@@ -293,7 +294,7 @@ Public Class FilterTransferBill
 
         ' Zero months is treated as one.
         If StockSaleMonths = 0 Then StockSaleMonths = 1
-        CmbMths.Text = CStr(StockSaleMonths) & " Months"
+        CmbMths.Text = CStr(StockSaleMonths).PadLeft(2) & " Months"
 
     End Sub
 
