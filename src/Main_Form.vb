@@ -27,8 +27,8 @@ Partial Public Class Main_Form
 
 
     Private Sub Main_Form_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
-        ' Asc gives the ANSI code of the typed character, and 27 is Escape.
-        Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
+        ' AscW gives the Unicode code of the typed character, and 27 is Escape.
+        Dim KeyAscii As Integer = AscW(eventArgs.KeyChar)
 
         If KeyAscii = 27 Then
             Me.Close()
@@ -36,7 +36,7 @@ Partial Public Class Main_Form
 
         ' Writes the key back unchanged. A code of 0 marks the key as handled so no control
         ' receives it.
-        eventArgs.KeyChar = Chr(KeyAscii)
+        eventArgs.KeyChar = ChrW(KeyAscii)
         If KeyAscii = 0 Then
             eventArgs.Handled = True
         End If
@@ -249,7 +249,7 @@ Partial Public Class Main_Form
     End Sub
 
     Public Sub MainFormPanelUpdate()
-        ShowCompany(ReportCompany)
+        ShowCompany(Replace(ReportCompany, "&", "&&"))
 
         sX = My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & My.Application.Info.Version.Build & My.Application.Info.Version.Revision
         StatusBar1.Panels(0).Text = "Cargo Manager v" & sX
@@ -318,7 +318,7 @@ Partial Public Class Main_Form
         CargoManager.DataSource.ShowDialog()
         LblUser.TextAlign = ContentAlignment.TopCenter
         LblUser.ForeColor = System.Drawing.Color.Purple
-        LblUser.Text = ReportCompany
+        LblUser.Text = Replace(ReportCompany, "&", "&&")
 
 
     End Sub
@@ -933,6 +933,7 @@ Partial Public Class Main_Form
 
         RptNo = "INVAVL"
         Call InitialiseReport(RptNo, ReportIsValid) ' initialise the report
+        If Not ReportIsValid Then Exit Sub
         Call INVAVLReportModule(RptNo)
 
 
@@ -942,6 +943,7 @@ Partial Public Class Main_Form
 
         RptNo = "INVDTL"
         Call InitialiseReport(RptNo, ReportIsValid) ' initialise the report
+        If Not ReportIsValid Then Exit Sub
 
         Call INVDTLReportModule(RptNo)
 
@@ -952,6 +954,7 @@ Partial Public Class Main_Form
     Private Sub MnuRptItemLbls_Click(sender As Object, e As EventArgs) Handles MnuRptItemLbls.Click
         RptNo = "ITMLBLS"
         Call InitialiseReport(RptNo, ReportIsValid) ' initialise the report
+        If Not ReportIsValid Then Exit Sub
 
         Call PrintItemLabels(RptNo)
 
@@ -961,6 +964,7 @@ Partial Public Class Main_Form
     Private Sub MnuRptLocations_Click(sender As Object, e As EventArgs) Handles MnuRptLocations.Click
         RptNo = "INVLCN"
         Call InitialiseReport(RptNo, ReportIsValid) ' initialise the report
+        If Not ReportIsValid Then Exit Sub
 
         Call INVLCNReportModule(RptNo)
 
@@ -972,6 +976,7 @@ Partial Public Class Main_Form
 
         RptNo = "LNDCOST"
         Call InitialiseReport(RptNo, ReportIsValid) ' initialise the report
+        If Not ReportIsValid Then Exit Sub
         Call LandedCostReport(RptNo)
 
 
@@ -981,6 +986,7 @@ Partial Public Class Main_Form
 
         RptNo = "REORDER"
         Call InitialiseReport(RptNo, ReportIsValid) ' initialise the report
+        If Not ReportIsValid Then Exit Sub
 
         ' This menu picks the ReOrder module by UseInteractive, while the reports grid picks it by
         ' UseStatic.
@@ -995,6 +1001,7 @@ Partial Public Class Main_Form
 
         RptNo = "PRCHCRY"
         Call InitialiseReport(RptNo, ReportIsValid) ' initialise the report
+        If Not ReportIsValid Then Exit Sub
 
         Call PurchCryReport(RptNo)
 
@@ -1006,6 +1013,7 @@ Partial Public Class Main_Form
 
         RptNo = "PRCHITM"
         Call InitialiseReport(RptNo, ReportIsValid) ' initialise the report
+        If Not ReportIsValid Then Exit Sub
 
         Call ITMPURCHReportModule(RptNo)
 
@@ -1016,6 +1024,7 @@ Partial Public Class Main_Form
 
         RptNo = "PRCHDTL"
         Call InitialiseReport(RptNo, ReportIsValid) ' initialise the report
+        If Not ReportIsValid Then Exit Sub
 
         Call PRCHDS_ReportModule(RptNo)
 
@@ -1026,6 +1035,7 @@ Partial Public Class Main_Form
 
         RptNo = "PRCHSUM"
         Call InitialiseReport(RptNo, ReportIsValid) ' initialise the report
+        If Not ReportIsValid Then Exit Sub
 
         Call PRCHDS_ReportModule(RptNo)
 
@@ -1037,6 +1047,7 @@ Partial Public Class Main_Form
 
         RptNo = "ITSCIT"
         Call InitialiseReport(RptNo, ReportIsValid) ' initialise the report
+        If Not ReportIsValid Then Exit Sub
 
         Call ITPReportModule(RptNo)
 
@@ -1047,6 +1058,7 @@ Partial Public Class Main_Form
 
         RptNo = "SALECRY"
         Call InitialiseReport(RptNo, ReportIsValid) ' initialise the report
+        If Not ReportIsValid Then Exit Sub
 
         Call SalesByCurrencyReport(RptNo)
 
@@ -1056,6 +1068,7 @@ Partial Public Class Main_Form
     Private Sub MnuRptSalesCustSP_Click(sender As Object, e As EventArgs) Handles MnuRptSalesCustSP.Click
         RptNo = "SALECSP"
         Call InitialiseReport(RptNo, ReportIsValid) ' initialise the report
+        If Not ReportIsValid Then Exit Sub
         Call SaleCustSPReport(RptNo)
 
 
@@ -1065,6 +1078,7 @@ Partial Public Class Main_Form
 
         RptNo = "SALEITM"
         Call InitialiseReport(RptNo, ReportIsValid) ' initialise the report
+        If Not ReportIsValid Then Exit Sub
 
         Call ITMSALEReportModule(RptNo)
 
@@ -1075,6 +1089,7 @@ Partial Public Class Main_Form
 
         RptNo = "SALEORD"
         Call InitialiseReport(RptNo, ReportIsValid) ' initialise the report
+        If Not ReportIsValid Then Exit Sub
 
         Call SaleOrderStatus(RptNo)
 
@@ -1084,6 +1099,7 @@ Partial Public Class Main_Form
 
         RptNo = "ITSITM"
         Call InitialiseReport(RptNo, ReportIsValid) ' initialise the report
+        If Not ReportIsValid Then Exit Sub
 
         Call ITPReportModule(RptNo)
 
@@ -1093,6 +1109,7 @@ Partial Public Class Main_Form
 
         RptNo = "INVTFR"
         Call InitialiseReport(RptNo, ReportIsValid) ' initialise the report
+        If Not ReportIsValid Then Exit Sub
         Call CreateTransferSummary(RptNo)
 
 
@@ -1102,6 +1119,7 @@ Partial Public Class Main_Form
 
         RptNo = "ITSVOL"
         Call InitialiseReport(RptNo, ReportIsValid) ' initialise the report
+        If Not ReportIsValid Then Exit Sub
         Call ITSVOLModule(RptNo)
 
     End Sub
@@ -1110,6 +1128,7 @@ Partial Public Class Main_Form
 
         RptNo = "SHIPITEM"
         Call InitialiseReport(RptNo, ReportIsValid) ' initialise the report
+        If Not ReportIsValid Then Exit Sub
         Call ShippingItems(RptNo)
 
     End Sub
@@ -1118,6 +1137,7 @@ Partial Public Class Main_Form
 
         RptNo = "SHIPRCD"
         Call InitialiseReport(RptNo, ReportIsValid) ' initialise the report
+        If Not ReportIsValid Then Exit Sub
         Call ShippingRecords(RptNo)
 
     End Sub
