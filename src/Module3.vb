@@ -492,7 +492,7 @@ Again1:
                     XLWS.Cells(XLRow, OrderDateCol).Value = "'" & PurchDate(Purchsub)
                     XLWS.Cells(XLRow, ArriveDateCol).Value = PurchArrivalDate(Purchsub)
                     XLWS.Cells(XLRow, ArrivePortCol).Value = PurchArrivalPort(Purchsub)
-                    XLWS.Cells(XLRow, ReceivedDateCol).Value = ShipShipCompany(ShipSub)
+                    XLWS.Cells(XLRow, ReceivedDateCol).Value = ""
                     ' Order quantities go under "On Order", and every other type goes under
                     ' "Inventory".
                     If PurchType(Purchsub) = "ORDER" Then
