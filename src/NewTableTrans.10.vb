@@ -92,6 +92,7 @@ Partial Module NewTableTrans
             sCrtItemUID = ""
 
             ' This clears the per-rate tax totals for each bill.
+            If TaxCodesRead = False Then ReadTaxCodes(TotLinkedTaxSub)
             ReDim TranTaxAmt(TotLinkedTaxSub)
 
             For LineNbr = 0 To list_bill.Lines.Count - 1
@@ -200,11 +201,18 @@ SkipLines:
             Roundup(TrnInclAmt, 2)
             Roundup(TrnExclAmt, 2)
 
+            If LinkedAccountsRead = False Then ReadLinkedAccounts()
             sCrtAcCode = CompanyInfo.LinkedPayablesFreightAcCode
             XTrnAmt = TrnExclAmt
             XGSTAmt = TrnInclAmt - TrnExclAmt
 
             Roundup(XGSTAmt, 2)
+            For I = 1 To TotLinkedTaxSub
+                If LinkedGSTCode(I) = sCrtTaxCode Then
+                    TranTaxAmt(I) += XGSTAmt
+                    Exit For
+                End If
+            Next
             sCrtJobCode = ""
             sCrtItemUID = ""
 
