@@ -11,8 +11,8 @@ Partial Module NewTableTrans
 
 
     ''' <summary>
-    ''' Loads item bills and posts their totals to the transaction table. When CashBasis is off, it
-    ''' reads the single bill whose UID is passed in. When CashBasis is on, it reads every bill
+    ''' Loads item bills and posts their totals to the transaction table. When CashBasis is on, it
+    ''' reads the single bill whose UID is passed in. When CashBasis is off, it reads every bill
     ''' dated inside the report range. XSourceUID is ByRef, and each bill's UID overwrites it when
     ''' not on cash basis.
     ''' </summary>
@@ -22,12 +22,12 @@ Partial Module NewTableTrans
         Dim ItemBillCollection As New Collection
         Dim ItemBillLine As New ItemBill
         Try
-            If CashBasis Then
+            If Not CashBasis Then
                 ' get transactions that have had a progress claim in the date range and filter later
                 sX = "?$filter=Date gt datetime'" & sAPIFromDateLessOne & "' and Date lt datetime'" & sAPIToDatePlusOne & "'"
             Else
-                ' Outside cash basis the filter matches one bill by its UID, so at most one bill
-                ' is processed.
+                ' On cash basis the filter matches one bill by its UID, so at most one bill is
+                ' processed.
                 sX = "?$filter=UID eq guid'" & XSourceUID & "'"
             End If
             ' Results come back in pages. Every page is gathered before any posting, so a failure
@@ -119,6 +119,7 @@ Partial Module NewTableTrans
                 ReDim TranCOS_JobCode(MaxIncTrnSub)
 
                 ' One slot per linked tax code, indexed from 1 to match LinkedGSTCode.
+                If TaxCodesRead = False Then ReadTaxCodes(TotLinkedTaxSub)
                 ReDim TranTaxAmt(TotLinkedTaxSub)
 
                 Dim TotalLines As Short = ItemBillLine.Lines.Count - 1
@@ -173,10 +174,10 @@ Partial Module NewTableTrans
                     ' XGSTCopy keeps the line's GST for the tax totals at the end of the line,
                     ' because the inventory path sets XGSTAmt to 0.
                     XGSTCopy = XGSTAmt
-                    ' Inventory is posted at the exclusive amount with no GST. The tax is carried
-                    ' only through TranTaxAmt.
+                    ' Inventory is posted at the exclusive amount (its paid share on cash basis) with no
+                    ' GST. The tax is carried only through TranTaxAmt.
                     If XInventoryAcCode <> "" Then  '  Add Trn to Invoice Lines  has to be done first because of //--
-                        If CashBasis Then TrnTotal = CDbl(TrnExclAmt) * PerCentPaid
+                        If CashBasis Then TrnExclAmt = CDbl(TrnExclAmt) * PerCentPaid
                         Roundup(TrnInclAmt, 2)
                         Roundup(TrnExclAmt, 2)
                         XTrnAmt = TrnExclAmt
@@ -243,7 +244,7 @@ Partial Module NewTableTrans
                         For I = 1 To TotCOSTrnSub
                             ' Cost-of-sales entries are merged only when both the account and the
                             ' job code match, so each job keeps its own total.
-                            If TranCOS_Code(I) = XCostofSalesAcCode And TranCOS_JobCode(I) = sCrtJobCode Then  ' Already in list
+                            If TranCOS_Code(I) = XExpenseAcCode And TranCOS_JobCode(I) = sCrtJobCode Then  ' Already in list
                                 TranCOS_Amt(I) += XTrnAmt
                                 TranCOS_GSTAmt(I) += XGSTAmt
                                 K = I
@@ -261,7 +262,7 @@ Partial Module NewTableTrans
                                 ReDim Preserve TranCOS_GSTAmt(MaxCOSTrnSub)
                                 ReDim Preserve TranCOS_JobCode(MaxCOSTrnSub)
                             End If
-                            TranCOS_Code(TotCOSTrnSub) = XCostofSalesAcCode
+                            TranCOS_Code(TotCOSTrnSub) = XExpenseAcCode
                             TranCOS_ItemUID(TotCOSTrnSub) = sCrtItemUID
                             TranCOS_Amt(TotCOSTrnSub) = XTrnAmt
                             TranCOS_GSTAmt(TotCOSTrnSub) = XGSTAmt
@@ -312,11 +313,17 @@ Partial Module NewTableTrans
                 Roundup(TrnInclAmt, 2)
                 Roundup(TrnExclAmt, 2)
                 ' Freight goes to the linked payables freight account with no job or item, and its
-                ' GST is carried on the line itself.
+                ' GST is carried on the line itself and added to the bill's tax totals.
                 sCrtAcCode = CompanyInfo.LinkedPayablesFreightAcCode
                 XTrnAmt = TrnExclAmt
                 XGSTAmt = TrnInclAmt - TrnExclAmt
                 Roundup(XGSTAmt, 2)
+                For I = 1 To TotLinkedTaxSub
+                    If LinkedGSTCode(I) = sCrtTaxCode Then
+                        TranTaxAmt(I) += XGSTAmt
+                        Exit For
+                    End If
+                Next
                 sCrtJobCode = ""
                 sCrtItemUID = ""
                 sCreditDebit = ""
