@@ -24,8 +24,8 @@ Partial Module NewTableTrans
     Private XTaxRMthd As String
 
     ''' <summary>
-    ''' Under cash basis this reads every bill in the date range. Otherwise it reads only the bill
-    ''' whose UID is passed in, and XSourceUID is overwritten with each bill's UID.
+    ''' Under accrual basis this reads every bill in the date range, and XSourceUID is overwritten
+    ''' with each bill's UID. Under cash basis it reads only the bill whose UID is passed in.
     ''' </summary>
     Private Sub ReadPurchMiscellaneousInvoices(ByRef XSourceUID As String)
         Dim serviceEntry1 As New MYOB.AccountRight.SDK.Services.Purchase.MiscellaneousBillService(APIConfig, Nothing, APITokens)
@@ -34,7 +34,7 @@ Partial Module NewTableTrans
         Dim oPGSet As Contracts.Version2.PagedCollection(Of Contracts.Version2.Purchase.MiscellaneousBill)
 
         Try
-            If CashBasis <> 0 Then
+            If CashBasis = 0 Then
                 ' Using gt with the day before and lt with the day after makes both end dates
                 ' inclusive.
                 sX = "?$filter=Date gt datetime'" & sAPIFromDateLessOne & "' and Date lt datetime'" & sAPIToDatePlusOne & "'"
@@ -235,6 +235,7 @@ Partial Module NewTableTrans
             ReDim TranInv_Amt(MaxInvTrnSub)
             ReDim TranInv_ItemUID(MaxInvTrnSub)
             ReDim TranInv_Code(MaxInvTrnSub)
+            TotInvTrnSub = 0
 
             For LineNbr = 0 To oPG.Lines.Count - 1
                 If oPG.Lines(LineNbr).Amount = 0 Then Continue For ' If ZERO don't give a toss
