@@ -52,9 +52,7 @@ Partial Module NewTableTrans
             ' Reset for each payment so the linked-account line below is written at most once per
             ' payment.
             LastSourceUID = ""
-            If Not CashBasis Then
-                XSourceUID = CustomerPayment.UID.ToString
-            End If
+            XSourceUID = CustomerPayment.UID.ToString
             sCrtAcCode = CustomerPayment.Account.DisplayID.ToString
             XAmtReceived = CustomerPayment.AmountReceived
             XTrnAmt = CustomerPayment.AmountReceived
@@ -173,7 +171,7 @@ Partial Module NewTableTrans
 
     ''' <summary>
     ''' Reads supplier payments for the period. Every payment gets a line against its own account
-    ''' and a credit against linked payables, whatever the basis.
+    ''' and a debit against linked payables, whatever the basis.
     ''' </summary>
     Private Sub ReadSupplierPayments()
         Dim SupplierPaymentservice = New Purchase.SupplierPaymentService(APIConfig, Nothing, APITokens)
@@ -213,9 +211,7 @@ Partial Module NewTableTrans
             XTaxRMthd = "P"
             GSTAccount = 0
             LastSourceUID = ""
-            If Not CashBasis Then
-                XSourceUID = SupplierPayment.UID.ToString
-            End If
+            XSourceUID = SupplierPayment.UID.ToString
             sCrtAcCode = SupplierPayment.Account.DisplayID.ToString
             XAmountpaid = SupplierPayment.AmountPaid
             XTrnAmt = SupplierPayment.AmountPaid
