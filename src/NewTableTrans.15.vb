@@ -27,9 +27,9 @@ Partial Module NewTableTrans
         ' CShort of a Boolean gives -1 or 0, so this bitwise And is nonzero only for BSCASH with a
         ' nonzero CashBasis.
         If CShort(RptNo = "BSCASH") And CashBasis Then
-            ' sCrtLD here is the value it held on entry. It is set from the account code only
-            ' further down.
-            If sXTypeID = "GJ" And sCrtLD > "3" Then Exit Sub
+            ' The leading digit is taken from the current account code here. sCrtLD is set from
+            ' it only further down.
+            If sXTypeID = "GJ" And Left(sCrtAcCode, 1) > "3" Then Exit Sub
             XAccountUID = BSAccountUID
             XTrnAmt = BSAmt
             XAmt = BSAmt
