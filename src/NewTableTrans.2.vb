@@ -53,9 +53,9 @@ Partial Module NewTableTrans
             ReDim TranTaxAmt(TotLinkedTaxSub)
 
             sXDate = Left(ThisGeneralJournalRec.DateOccurred.ToString, 10)
-            ' This assumes the date text is dd/mm/yyyy. For example, "15/03/2021" becomes
+            ' The key is built from the date itself as yyyymmdd. For example, 15 March 2021 becomes
             ' "20210315", so string comparison orders by date.
-            sXDateYMD = Mid(sXDate, 7, 4) & Mid(sXDate, 4, 2) & Mid(sXDate, 1, 2)
+            sXDateYMD = ThisGeneralJournalRec.DateOccurred.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture)
 
             If sXDateYMD >= sFromYMD And sXDateYMD <= sToYMD Then
             Else
