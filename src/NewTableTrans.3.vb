@@ -42,7 +42,7 @@ Partial Module NewTableTrans
             Progress.Text = "Reading Spend Money"
 
         Catch myErr As System.Exception
-            sX = "No Spend Money Entries found"
+            sX = "Reading Spend Money failed: " & myErr.Message
             Okay = False
             Exit Sub
         End Try
