@@ -129,7 +129,12 @@ Partial Module NewTableTrans
                         sCrtJobCode = ""
                     End Try
                     XTaxRMthd = "S"
-                    sCrtAcUID = singleRM.Lines(LineNbr).Account.UID.ToString
+                    Try
+                        sCrtAcUID = singleRM.Lines(LineNbr).Account.UID.ToString
+                    Catch ex As Exception
+                        ' A line with no account is skipped and adds nothing to the GST totals.
+                        Continue For
+                    End Try
                     CheckGSTAccount()
                     Try
                         sCrtAcCode = singleRM.Lines(LineNbr).Account.DisplayID
