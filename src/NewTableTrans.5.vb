@@ -79,6 +79,7 @@ Partial Module NewTableTrans
 
             ' Cleared for each invoice so tax totals never carry over. Only indexes 1 to
             ' TotLinkedTaxSub are used.
+            If Not TaxCodesRead Then ReadTaxCodes(TotLinkedTaxSub)
             ReDim TranTaxAmt(TotLinkedTaxSub)
             For LineNbr = 0 To SSvcInvoice.Lines.Count - 1
                 If SSvcInvoice.Lines(LineNbr).Total = 0 Then Continue For
@@ -188,6 +189,13 @@ Partial Module NewTableTrans
                 sCreditDebit = ""
 
                 UpdateInvoiceLine()
+
+                For I = 1 To TotLinkedTaxSub
+                    If LinkedGSTCode(I) = sCrtTaxCode Then
+                        TranTaxAmt(I) = TranTaxAmt(I) + XGSTAmt
+                        Exit For
+                    End If
+                Next I
             End If
 
             ' LastSourceUID is cleared for each invoice, so the debtors control line is posted
