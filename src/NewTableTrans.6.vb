@@ -376,11 +376,15 @@ Partial Module NewTableTrans
             sCreditDebit = "C"
             Call UpdateInvoiceLine()
 SkipFreight:
-            ' The receivables debit carries the invoice's full total. Tax is then credited from
-            ' the per-code totals built from the lines.
+            ' The receivables debit carries the invoice's total, scaled by the paid share on cash
+            ' basis. Tax is then credited from the per-code totals built from the lines.
             If LastSourceUID <> XSourceUID Then
                 sCrtAcCode = CompanyInfo.LinkedReceivablesAcCode
                 XTrnAmt = TotalAmount
+                If CashBasis <> 0 Then
+                    XTrnAmt = CDec(XTrnAmt * PerCentPaid)
+                    Call Roundup(XTrnAmt, 2)
+                End If
                 XGSTAmt = 0
                 sCrtJobCode = ""
                 sCrtItemUID = ""
