@@ -342,9 +342,13 @@ Partial Module NewTableTrans
 
       sXDatePaid = Left(aTransaction.DateOccurred, 10)
       sXDate = sXDatePaid
-      ' This reorders the first ten characters as dd/mm/yyyy into yyyymmdd, for comparison with
-      ' sFromYMD and sToYMD.
-      sXDateYMD = Mid(sXDatePaid, 7, 4) & Mid(sXDatePaid, 4, 2) & Mid(sXDatePaid, 1, 2)
+      ' This reorders the first ten characters into yyyymmdd, for comparison with sFromYMD and
+      ' sToYMD. DMY takes dd/mm/yyyy, and any other format takes mm/dd/yyyy.
+      If WinDateFormat = "DMY" Then
+        sXDateYMD = Mid(sXDatePaid, 7, 4) & Mid(sXDatePaid, 4, 2) & Mid(sXDatePaid, 1, 2)
+      Else
+        sXDateYMD = Mid(sXDatePaid, 7, 4) & Mid(sXDatePaid, 1, 2) & Mid(sXDatePaid, 4, 2)
+      End If
       sXRef = aTransaction.DisplayID
       GSTAccount = 0
 
@@ -352,10 +356,11 @@ Partial Module NewTableTrans
       ' A journal may have no source transaction, and then its type is left empty.
       Try
         sTransType = aTransaction.SourceTransaction.TransactionType.ToString
+        XSourceUID = aTransaction.SourceTransaction.UID.ToString
       Catch ex As Exception
         sTransType = ""
+        XSourceUID = ""
       End Try
-      XSourceUID = aTransaction.SourceTransaction.UID.ToString
       ConvertAPIJournalTypeID(sJournalType, sTransType, sXTypeID)
 
       If sXDateYMD >= sFromYMD And sXDateYMD <= sToYMD Then
@@ -467,6 +472,11 @@ Partial Module NewTableTrans
       End If
 
       If GetActualsforLastYear Then
+        If RptSub > UBound(RptLastMth) Then
+          ReDim Preserve RptLastMth(MaxRptSub)
+          ReDim Preserve RptLastYtd(MaxRptSub)
+          ReDim Preserve RptLastAnn(MaxRptSub)
+        End If
         If PdOkay Then RptLastMth(RptSub) += XAmt
         If YtdOkay Then RptLastYtd(RptSub) += XAmt
         If AnnOkay Then RptLastAnn(RptSub) += XAmt
@@ -474,6 +484,11 @@ Partial Module NewTableTrans
         ' The month column comes from characters 5-6 of the yyyymmdd date, so "03" goes to column
         ' 3. The first dimension is the calendar month, not the month of the financial year.
         N = Val(Mid(sXThisDate, 5, 2))
+        If RptSub > UBound(RptActPd) Then
+          ReDim Preserve RptActPd(MaxRptSub)
+          ReDim Preserve RptActYtd(MaxRptSub)
+          ReDim Preserve RptAct12Mths(UBound(RptAct12Mths, 1), MaxRptSub)
+        End If
         RptAct12Mths(N, RptSub) += XAmt
         If PdOkay Then RptActPd(RptSub) += XAmt
         If YtdOkay Then RptActYtd(RptSub) += XAmt
@@ -504,8 +519,8 @@ SkipAccount:
       TotRptSub = TotRptSub + 1
       ' The array grows 200 slots at a time, and ReDim Preserve keeps the rows already filled.
       If TotRptSub > MaxRptSub Then
-        MaxArySub = MaxArySub + 200
-        ReDim Preserve RptAcSub(MaxArySub)
+        MaxRptSub = MaxRptSub + 200
+        ReDim Preserve RptAcSub(MaxRptSub)
       End If
       RptSub = TotRptSub
       RptAcSub(RptSub) = AcSub
