@@ -278,7 +278,7 @@ Partial Module ReportINVS
             ' DateSerial rolls a negative day back across month and year boundaries, so this gives
             ' a date 183 days before the To date. The next line expects that date as dd/MM/yyyy
             ' text and rearranges it to yyyy-MM-dd, so 15/09/2023 becomes 2023-09-15.
-            sFromDate = DateSerial(YY, MM, DD - 183)
+            sFromDate = DateSerial(YY, MM, DD - 183).ToString("dd/MM/yyyy")
             sAPIFromDate = Right$(sFromDate, 4) & "-" & Mid$(sFromDate, 4, 2) & "-" & Mid$(sFromDate, 1, 2)
 
             ThisMM = Val(Mid$(sTodaysDate, 4, 2))
@@ -1536,6 +1536,7 @@ Partial Module ReportINVS
                             SupplTotCost = 0
                             SupplTotUnits = 0
                             SupplTotOnHand = 0
+                            SupplTotOnHand2 = 0
                             SupplSOHValue = 0
 
                         End If
@@ -1586,6 +1587,7 @@ Partial Module ReportINVS
                             GroupTotCost = 0
                             GroupTotUnits = 0
                             GroupTotOnHand = 0
+                            GroupTotOnHand2 = 0
                             GroupSOHValue = 0
 
                         End If
@@ -1693,6 +1695,7 @@ Partial Module ReportINVS
                     GroupTotOnHand2 = GroupTotOnHand2 + TotOnHand2
 
                     '21/05/06
+                    TotSOHValue = AryAvStockValue(ArySub)
                     GroupSOHValue = GroupSOHValue + TotSOHValue
 
                     SupplTotSales = SupplTotSales + TotSales
