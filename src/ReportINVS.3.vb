@@ -210,6 +210,8 @@ Partial Module ReportINVS
             If RptNo = "INVST" Then
                 sX &= ", Stock Turn calculation uses "
                 If UseSales Then sX &= "sales" Else sX &= "COS"
+                XLWS.Cells(XLRow, "A").Value = sX
+                XLRow += 1
             Else
                 If IncludeSales Then
                     sX &= ", Shows all Sales and Orders"
