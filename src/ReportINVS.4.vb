@@ -37,6 +37,7 @@ Partial Module ReportINVS
         Else
             ' Only the first page sets scaling. Excel applies FitToPagesWide only when Zoom is
             ' False, so the sheet prints one page wide and as many pages tall as needed.
+            XLWS.ResetAllPageBreaks()
             XLWS.PageSetup.FitToPagesTall = False
             XLWS.PageSetup.FitToPagesWide = 1
             XLWS.PageSetup.Zoom = False
@@ -47,7 +48,7 @@ Partial Module ReportINVS
 
 
         XLCol = 1
-        XLWS.ResetAllPageBreaks() : XLWS.PageSetup.FitToPagesTall = False : XLWS.PageSetup.FitToPagesWide = 1 : XLWS.PageSetup.Zoom = False
+        XLWS.PageSetup.FitToPagesTall = False : XLWS.PageSetup.FitToPagesWide = 1 : XLWS.PageSetup.Zoom = False
         XLWS.Columns(ItemCodeCol & ":" & ItemCodeCol).ColumnWidth = 15
         XLWS.Columns(ItemNameCol & ":" & ItemNameCol).ColumnWidth = 20
         If ShowCustomList <> 0 Then
