@@ -17,7 +17,6 @@ Module ReportITMLBL
         Dim ItemSub As Integer
         Dim Nbr As Integer = 0
 
-        AllCommonStuff.LblsPerRow = 0
         ReDim AryTBItemSelected(Nbr)
         ReDim LblCode(AllCommonStuff.LblsPerRow)
         ReDim LblName(AllCommonStuff.LblsPerRow)
