@@ -42,9 +42,9 @@ Partial Module ReportITP
         MergeCols = "DF"
         ' Without cost columns the heading is merged over the narrower B to D range.
         If NoCostCols Then MergeCols = "BD"
-        ' Clears earlier breaks first so that repeated calls for each page do not pile up
-        ' duplicate breaks.
-        XLWS.ResetAllPageBreaks()
+        ' Clears earlier breaks only before anything is printed, so horizontal breaks added for
+        ' earlier groups are kept.
+        If Not SomethingPrinted Then XLWS.ResetAllPageBreaks()
         ' Converts a one-letter column to a number, then adds one so the vertical break falls just
         ' right of the last report column. For example, "H" gives 72 - 64 + 1 = 9. Columns with
         ' two letters would not convert this way.
