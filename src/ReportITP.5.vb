@@ -48,8 +48,6 @@ Partial Module ReportITP
                 End If
             End If
 
-            DT_CustFirstSaleUID(CustSub) = sSaleUID
-
             sXCustName = DT_CustName(CustSub)
             If (RptNo = "ITSCIT" Or RptNo = "ITSITM" Or RptNo = "SCSHIP") And UseShippingAddress Then
                 If MergeCustomers = 0 Then
