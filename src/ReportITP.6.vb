@@ -133,7 +133,7 @@ Partial Module ReportITP
                                                 sXIdentName = IDFDescr(N)
                                                 CustGroupID = N
                                             End If
-                                            If ItmCustIdent(ArySub) = sXIdentName And ItmItemSub(ArySub) = ItemSub Then
+                                            If IDFSelected(N) AndAlso ItmCustIdent(ArySub) = sXIdentName And ItmItemSub(ArySub) = ItemSub Then
                                                 ITSub = ArySub
                                                 ' This leaves only the letter loop. The ITSub test
                                                 ' below then ends the row search.
@@ -157,7 +157,7 @@ Partial Module ReportITP
                                             End If
                                         End If
                                     End If
-                                    Exit For
+                                    If ITSub > 0 Then Exit For
                                 Else
                                     If ReportByItemGroup Then
                                         If ItmCustListCustID(ArySub) = CustGroupID And ItmCustListItemID(ArySub) = ItemGroupID Then
