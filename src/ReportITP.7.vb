@@ -45,9 +45,9 @@ Partial Module ReportITP
                     Next
                 Loop
             Catch myException As Exception
-                ' Any failure during the download is reported as "no orders found", clears Okay,
+                ' Any failure during the download is reported with its error message, clears Okay,
                 ' and ends the routine.
-                sX = "No Item Sale Orders found"
+                sX = "Item Sales Orders could not be read: " & myException.Message
                 iMsgR = CShort(MsgBox(sX))
                 Okay = False
                 ReadingDBase.Close()
@@ -315,6 +315,7 @@ SkipThisOne:
                 End If
             Next
         End If
+        If RecCount = 0 Then ReadingDBase.Close()
         ' The progress form is closed only if it was shown, which needs at least one downloaded
         ' order.
         If ProgressShowing = True Then
