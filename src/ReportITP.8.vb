@@ -74,7 +74,7 @@ Partial Module ReportITP
                 ' Tax-inclusive totals are split back out, e.g. rate 10 and total 110 gives 110 /
                 ' 110 * 100 = 100 excl and 10 GST. An exclusive total of 100 gives 110 incl.
                 TrnInclAmt = TrnTotal : TrnExclAmt = TrnTotal / (100 + XTaxRate) * 100
-                TotV = TotV / (100 + XTaxRate) * 1000 : XPrice = XPrice / (100 + XTaxRate) * 100
+                TotV = TotV / (100 + XTaxRate) * 100 : XPrice = XPrice / (100 + XTaxRate) * 100
             Else
                 TrnInclAmt = TrnTotal * (100 + XTaxRate) / 100
                 TrnExclAmt = TrnTotal
@@ -98,7 +98,7 @@ Partial Module ReportITP
                     If ItemQtyOH(ItemSub) > 0 Then
                         TotV = ItemValOH(ItemSub) / ItemQtyOH(ItemSub)
                     Else
-                        XCOS = 0
+                        TotV = 0
                     End If
                 End If
                 XCOS = TotV * XQty
