@@ -152,7 +152,7 @@ Partial Module ReportITP
             OneLinePerCustomer = 0
             UseLastCost = UseLastCost
             UseStandardCost = UseStandardCost
-            If UseLastCost = 0 And UseLastCost = 0 Then UseAverageCost = -1 Else UseAverageCost = 0
+            If UseLastCost = 0 And UseStandardCost = 0 Then UseAverageCost = -1 Else UseAverageCost = 0
             IncludeUnitSales = IncludeUnitSales
             UnitSalePeriod = FilterITSC.UnitSalePeriod
             InvoiceTotalsOnly = FilterITSC.InvoiceTotalsOnly
@@ -729,6 +729,7 @@ Partial Module ReportITP
                     If Okay = False Then Continue For
                 Else
                     If RptNo = "ITSCIT" Or RptNo = "ITSVOL" Then
+                        CustGroupID = ItmCustListCustID(ArySub)
                         For I = 1 To TotGroupSub
                             If AryGroupID(I) = CustGroupID Then If Not ArySCItemSelected(I) Then Okay = False
                         Next I
@@ -766,6 +767,7 @@ Partial Module ReportITP
                     If Not AryTBItemSelected(ItemSub) Then sXItemCode = "" : sXItemName = "" : Okay = False
                 Else
                     GroupSub = 0
+                    If FilterByItemGroup Or ReportByItemGroup Then XGroupID = ItmCustListItemID(ArySub)
                     For I = 1 To TotGroupSub
                         If AryGroupID(I) = XGroupID Then GroupSub = I : Exit For
                     Next I
@@ -919,7 +921,7 @@ Partial Module ReportITP
             If ForeignSalesFound And Not ConvertToLocal Then
                 SingleCurrency = 0
                 FilterCurrency.ShowDialog()
-                If ExitOkay = 0 Then Exit Sub
+                If ExitOkay = 0 Then MainWrapup() : Exit Sub
             Else
                 ConvertToLocal = -1
             End If
@@ -949,6 +951,7 @@ Partial Module ReportITP
                 ' "ALL" keeps everything, and a blank choice matches lines that have no foreign
                 ' code.
                 If ForeignSalesFound Then
+                    Okay = True
                     If ConvertToLocal = 0 Then
                         Okay = False
                         If SelectedCurrCode = "ALL" Then Okay = True
@@ -1340,7 +1343,7 @@ SkipSortEntry:
                         Mid(SortArray(SortSub), ACol, RptItemNameLen) = sCrtItemName
                     Else
                         If FilterByItemGroup Or ReportByItemGroup Then
-                            Mid(SortArray(SortSub), GroupPos, GroupNameLen) = sXItemGroup
+                            Mid(SortArray(SortSub), GroupPos, GroupNameLen) = sCrtItemGroup
                             Mid(SortArray(SortSub), ACol, RptItemNameLen) = sCrtItemName
                         ElseIf ReportByCustGroup Then
                             Mid(SortArray(SortSub), GroupPos, GroupNameLen) = sCrtGroup
@@ -1363,6 +1366,7 @@ SkipItemEntry:
         End If
         If TotSortSub = 0 Then
             N = MsgBox("No entries found matching the selection details", MsgBoxStyle.OkCancel, "No entries found")
+            MainWrapup()
         Else
             ' Only elements 1 to TotSortSub are sorted. Element 0 and any unused tail stay out of
             ' the range.
@@ -1375,7 +1379,7 @@ SkipItemEntry:
                     ExcelFile = -1
                     ExcelOutputFile = True
                 Else
-                    Exit Sub
+                    MainWrapup() : Exit Sub
                 End If
                 ' Output goes to a new workbook, and writing starts at row 1.
                 OpenExcelFile(XLAPP, XLWB, XLWS, "L")
@@ -1879,9 +1883,9 @@ SkipItemEntry:
                     FmtStr = FmtStr & "  " 'trying to push Decimal point out a bit w/o compromising columns
                 End If
                 sCrtCost = FmtStr
-                ' Profit is recomputed from sales and cost only for deduction format or standard
-                ' cost. Otherwise the stored profit of the sale line is used.
-                If DeductionFormat Or UseStandardCost Then TotProfit = TotSales - TotCost Else TotProfit = ItmProfit(ITSub)
+                ' Profit is recomputed from sales and cost only for deduction format, standard
+                ' cost or last cost. Otherwise the stored profit of the sale line is used.
+                If DeductionFormat Or UseStandardCost Or UseLastCost Then TotProfit = TotSales - TotCost Else TotProfit = ItmProfit(ITSub)
                 If TotProfit < 0 Then N = 1 Else N = 2
                 FmtStr = TotProfit : PrepareFigs(FmtStr, FmtDecimals, FmtLen, NbrWdth, FmtDlsn, "", FmtBrktFound)
                 sCrtProfit = FmtStr
