@@ -528,16 +528,16 @@ Partial Module ReportReOrder_S
 
             If ShowItem = True Then
 
-                LinesPerItem = 9
+                LinesPerItem = CShort(7 + TotLocnSub)
                 If SortSub = 1 Then
                     ItemRow = CShort(TotLines)
                 Else
                     ' Every item after the first starts below the previous item's block. The step
-                    ' is 9 fixed lines, plus that item's LinesSaleItems, LinesBuiltItems and
+                    ' is 7 fixed lines plus one per location, plus that item's LinesSaleItems, LinesBuiltItems and
                     ' LinesLastOrders, plus 2 spacer rows. Those counters are reset further down,
                     ' so here they still hold the previous item's values. Example: with 3
                     ' locations, a previous item with sales (6), no consumption (0) and two orders
-                    ' (3) moves ItemRow on by 9 + 6 + 0 + 3 + 2 = 20.
+                    ' (3) moves ItemRow on by 10 + 6 + 0 + 3 + 2 = 21.
                     ItemRow = CShort(ItemRow + LinesPerItem + LinesSaleItems + LinesBuiltItems + LinesLastOrders + 2)
                 End If
 
@@ -748,13 +748,13 @@ Partial Module ReportReOrder_S
                         'AND built items - do the differently
                         If ItemSalesQty(ItemSub) > 0 And ItemBuiltQty(ItemSub) > 0 Then
                             sX1 = "=ROUND(SUM(B" & CStr(WareHouseMthsRow + LocnSub) & ":M" & CStr(WareHouseMthsRow + LocnSub) & ")/12,2)"    '12/12Mth Avg
-                            sX2 = " + ROUND(SUM(B" & CStr(WareHouseMthsRow + LocnSub + 5) & ":M" & CStr(WareHouseMthsRow + LocnSub + 5) & ")/12,2)"    '12/12Mth Avg
+                            sX2 = " + ROUND(SUM(B" & CStr(WareHouseMthsRow + LocnSub + TotLocnSub + 3) & ":M" & CStr(WareHouseMthsRow + LocnSub + TotLocnSub + 3) & ")/12,2)"    '12/12Mth Avg
                             XLWS.Cells(XLRow, "G").Value = CStr(sX1 + sX2)
                             sX1 = "=ROUND(SUM(H" & CStr(WareHouseMthsRow + LocnSub) & ":M" & CStr(WareHouseMthsRow + LocnSub) & ")/6,2)"    '6/6 Mth Avg
-                            sX2 = " + ROUND(SUM(H" & CStr(WareHouseMthsRow + LocnSub + 5) & ":M" & CStr(WareHouseMthsRow + LocnSub + 5) & ")/6,2)"    '6/6 Mth Avg
+                            sX2 = " + ROUND(SUM(H" & CStr(WareHouseMthsRow + LocnSub + TotLocnSub + 3) & ":M" & CStr(WareHouseMthsRow + LocnSub + TotLocnSub + 3) & ")/6,2)"    '6/6 Mth Avg
                             XLWS.Cells(XLRow, "H").Value = CStr(sX1 + sX2)
                             sX1 = "=ROUND(SUM(K" & CStr(WareHouseMthsRow + LocnSub) & ":M" & CStr(WareHouseMthsRow + LocnSub) & ")/3,2)"    '3/3 Mth Avg
-                            sX2 = " + ROUND(SUM(K" & CStr(WareHouseMthsRow + LocnSub + 5) & ":M" & CStr(WareHouseMthsRow + LocnSub + 5) & ")/3,2)"    '3/3 Mth Avg
+                            sX2 = " + ROUND(SUM(K" & CStr(WareHouseMthsRow + LocnSub + TotLocnSub + 3) & ":M" & CStr(WareHouseMthsRow + LocnSub + TotLocnSub + 3) & ")/3,2)"    '3/3 Mth Avg
                             XLWS.Cells(XLRow, "I").Value = CStr(sX1 + sX2)
                         Else
                             XLWS.Cells(XLRow, "G").Value = "=ROUND(SUM(B" & CStr(WareHouseMthsRow + LocnSub) & ":M" & CStr(WareHouseMthsRow + LocnSub) & ")/12,2)"  '12 Mth Avg
@@ -842,7 +842,7 @@ Partial Module ReportReOrder_S
                         XLRow = CInt(XLRow + 1)
                         XLWS.Range("A" & CStr(XLRow), "A" & CStr(XLRow)).Font.Bold = False
 
-                        XLWS.Range("A" & CStr(ItemRow), "N" & CStr(XLRow)).Font.Bold = True
+                        XLWS.Range("A" & CStr(XLRow), "N" & CStr(XLRow)).Font.Bold = True
                         XLWS.Range("B" & CStr(XLRow), "N" & CStr(XLRow)).HorizontalAlignment = Constants.xlCenter
                         XLWS.Cells(XLRow, "A").Value = "Warehouse"
 
