@@ -75,20 +75,25 @@ Partial Module ReportReOrder_S
                     LocnSalesMthAmt(LocnSub, MM) = LocnSalesMthAmt(LocnSub, MM) + MonthSalesAmt(CrtSub)
                     LocnBuiltMthQty(LocnSub, MM) = LocnBuiltMthQty(LocnSub, MM) + MonthBuiltQty(CrtSub)
                     LocnBuiltMthAmt(LocnSub, MM) = LocnBuiltMthAmt(LocnSub, MM) + MonthBuiltAmt(CrtSub)
-                    TotalItemUnits(LocnSub) = TotalItemUnits(LocnSub) + MonthSalesQty(CrtSub)
+                    If UseSales Then
+                        TotalItemUnits(LocnSub) = TotalItemUnits(LocnSub) + MonthSalesQty(CrtSub)
+                    End If
+                    If UseBuiltItems Then
+                        TotalItemUnits(LocnSub) = TotalItemUnits(LocnSub) + MonthBuiltQty(CrtSub)
+                    End If
                     ' Months back from the current month. The current month gives 0, which becomes
                     ' 12. For example, month 2 now and month 11 in the record gives -9 + 12 = 3.
                     DiffV = CShort(ThisMM - MM)
                     If DiffV < 1 Then
                         DiffV = DiffV + 12
                     End If
-                    ' Only records two or three months back go into the three-month total. The
-                    ' six-month total uses two to six months back. Every month still counts in the
+                    ' Only records one to three months back go into the three-month total. The
+                    ' six-month total uses one to six months back. Every month still counts in the
                     ' twelve-month total.
-                    If DiffV > 1 And DiffV <= 3 Then
+                    If DiffV >= 1 And DiffV <= 3 Then
                         ThreeMthsTot(LocnSub) = ThreeMthsTot(LocnSub) + MonthSalesQty(CrtSub)
                     End If
-                    If DiffV > 1 And DiffV <= 6 Then
+                    If DiffV >= 1 And DiffV <= 6 Then
                         SixMthsTot(LocnSub) = SixMthsTot(LocnSub) + MonthSalesQty(CrtSub)
                     End If
                     ' Reset for each record, so after the loop this only reflects the last
@@ -224,8 +229,12 @@ Partial Module ReportReOrder_S
                 LocnOrders = LocnOrders + 1
             End If
         Next
-        ' ItemCartQty must not be zero. For example, 250 units needed with 24 per carton gives
-        ' 10.42, which rounds to 10 cartons. A negative total gives negative cartons.
+        ' A zero ItemCartQty is treated as one item per carton. For example, 250 units needed with
+        ' 24 per carton gives 10.42, which rounds to 10 cartons. A negative total gives negative
+        ' cartons.
+        If ItemCartQty = 0 Then
+            ItemCartQty = 1
+        End If
         ItemFinalTotal = CInt(ItemReOrderQty / ItemCartQty)
         Roundup(ItemFinalTotal, 0)
         ItemFinalTotal = ItemFinalTotal + ItemCartVariation
