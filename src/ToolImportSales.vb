@@ -116,7 +116,7 @@ show_locn:
             End If
         End If
         For LocnSub = 1 To TotLocnSub
-            If AryTBItemSelected(LocnSub) Then
+            If TotLocnSub = 1 OrElse AryTBItemSelected(LocnSub) Then
                 ActiveLocnSub = LocnSub
                 XLocnGuid = Locn_GUID(LocnSub)
                 sCrtLocationIdent = Locn_Code(LocnSub)
@@ -150,8 +150,8 @@ xx:
 
         sTxt = "Please enter a Category "
         sCategoryCode = UCase(InputBox(sTxt))
-        ' With no matching code, CatgySub stays 0 and XCatgyGuid keeps whatever value it already
-        ' had.
+        ' With no matching code, CatgySub stays 0 and the import stops with an "Invalid Category"
+        ' message.
         CatgySub = 0
         For I = 1 To TotCatgySub
             If CatgyCode(I) = sCategoryCode Then
@@ -159,14 +159,20 @@ xx:
                 XCatgyGuid = CatgyGUID(I)
             End If
         Next I
+        If CatgySub = 0 Then
+            sTxt = "Category not found " & sCategoryCode
+            iMsgR = MsgBox(sTxt, vbOKOnly, "Invalid Category")
+            Exit Sub
+        End If
 
 datex:
         Okay = False
         Do
             sTxt = "Please enter a Date for the Sales "
             sXYear = UCase(InputBox(sTxt))
+            If sXYear = "" Then Exit Sub
             ' The date is read as dd/mm/yyyy by position. For example, "15/03/2023" gives MM = 3
-            ' and YY = 2023. The prompt repeats until the month equals SingleMonthNbr.
+            ' and YY = 2023. The prompt repeats until the month equals SingleMonthNbr, or is left blank.
             MM = Val(Mid(sXYear, 4, 2))
             YY = Val(Mid(sXYear, 7, 4))
             If MM = SingleMonthNbr Then Okay = True
@@ -287,6 +293,7 @@ show_acct5:
         N = MsgBox(sTxt, vbYesNo, "Update sales")
         If N = vbNo Then Exit Sub
 
+        Dim AnyInvFailed As Boolean = False
         RecCount = 0
         For CustSub = 1 To TotCustSub
             'Need to check if there are any sales in the month - if not do NOT create prior sales
@@ -407,6 +414,7 @@ show_acct5:
                         MsgBox("Operation:  " + ex.Message)
                         AnErrorOccurred = True
                     End Try
+                    If AnErrorOccurred <> 0 Then AnyInvFailed = True
                 End If
                 APIInvRec = Nothing
             End If
@@ -420,9 +428,9 @@ show_acct5:
             Progress.Close()
             ProgressShowing = False
         End If
-        ' LinesBuilt and AnErrorOccurred are reset for each customer with sales, so this message
-        ' reflects only the last such customer.
-        If LinesBuilt > 0 And AnErrorOccurred = 0 Then
+        ' LinesBuilt and AnErrorOccurred are reset for each customer with sales; AnyInvFailed
+        ' records a failed insert for any customer.
+        If LinesBuilt > 0 And AnErrorOccurred = 0 And Not AnyInvFailed Then
             sTxt = "Sales have successfully been added "
             iMsgR = MsgBox(sTxt, vbOKOnly, "Stock Updated")
         Else
@@ -519,7 +527,7 @@ show_acct5:
         End If
     End Sub
     Public Sub IMPSALE_ReadPriorSalesExcelFile()
-        NbrExcelFields = 12
+        NbrExcelFields = 25
         LastBgtCol = NbrExcelFields
         ReDim ColumnIsMonth(NbrExcelFields)
         ReDim ColumnMthName(NbrExcelFields)
@@ -566,6 +574,7 @@ show_acct5:
             GoTo Close_file                                                         'Premature exit from the Sub, so the file mustbe closed
         End If
 
+        On Error GoTo local_error
         XLAPP = New Microsoft.Office.Interop.Excel.Application        'XLAPP is new instance of EXCEL
         XLWB = XLAPP.Workbooks.Open(PriorSalesPath & PriorSalesFile)
         RecCount = 0
@@ -589,6 +598,7 @@ show_acct5:
         SheetStarted = 0
         SheetName = XLWB.Worksheets.Item(SheetNbr).Name
         sXItemCode = ""
+        CustSub = 0
         For RowNbr = 1 To LastRow
             RowFields = 0
             If RowNbr = 1 Then
@@ -599,7 +609,7 @@ show_acct5:
                 ProgressShowing = True
                 BgtRowSub = 0
             End If
-            ' Only the first 12 columns of each row are read.
+            ' Only the first 25 columns of each row are read.
             For ColNbr = 1 To NbrExcelFields
                 ExcelField(ColNbr) = XLWS.Cells(RowNbr, ColNbr).Value
                 ExcelField(ColNbr) = RTrim(ExcelField(ColNbr))
