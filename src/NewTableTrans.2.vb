@@ -102,11 +102,9 @@ Partial Module NewTableTrans
 
                 XLineID = ThisGeneralJournalRec.Lines(LineNbr).RowId '' Sept 2020
 
-                sCrtAcUID = ThisGeneralJournalRec.Lines(LineNbr).Account.UID.ToString
-
-                CheckGSTAccount()
-
                 Try
+                    sCrtAcUID = ThisGeneralJournalRec.Lines(LineNbr).Account.UID.ToString
+                    CheckGSTAccount()
                     sCrtAcCode = ThisGeneralJournalRec.Lines(LineNbr).Account.DisplayID
                 Catch ex As Exception
                     GoTo NextAc

@@ -172,11 +172,9 @@ Partial Module NewTableTrans
                         sCrtJobCode = ""
                     End Try
 
-                    sCrtAcUID = tSpendMoney.Lines.ElementAtOrDefault(LineNbr).Account.UID.ToString()
-
-                    CheckGSTAccount()
-
                     Try
+                        sCrtAcUID = tSpendMoney.Lines.ElementAtOrDefault(LineNbr).Account.UID.ToString()
+                        CheckGSTAccount()
                         sCrtAcCode = tSpendMoney.Lines.ElementAtOrDefault(LineNbr).Account.DisplayID
                     Catch myErr As System.Exception
                         GoTo SkipIt

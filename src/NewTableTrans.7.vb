@@ -74,9 +74,9 @@ Partial Module NewTableTrans
                 ' Lines with a zero total are not booked.
                 If XM.Lines(LineNbr).Total = 0 Then Continue For
                 XLineID = XM.Lines(LineNbr).RowID
-                sCrtAcUID = XM.Lines(LineNbr).Account.UID.ToString
-                Call CheckGSTAccount()
                 Try
+                    sCrtAcUID = XM.Lines(LineNbr).Account.UID.ToString
+                    Call CheckGSTAccount()
                     sCrtAcCode = XM.Lines(LineNbr).Account.DisplayID
                 Catch ex As Exception
                     Continue For

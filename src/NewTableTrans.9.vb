@@ -93,10 +93,9 @@ Partial Module NewTableTrans
                     Continue For
                 End If
                 XLineID = MiscellaneousInvoice.Lines(LineNbr).RowID
-                sCrtAcUID = MiscellaneousInvoice.Lines(LineNbr).Account.UID.ToString
-                CheckGSTAccount()
-
                 Try
+                    sCrtAcUID = MiscellaneousInvoice.Lines(LineNbr).Account.UID.ToString
+                    CheckGSTAccount()
                     sCrtAcCode = MiscellaneousInvoice.Lines(LineNbr).Account.DisplayID
                 Catch ex As Exception
                     Continue For
