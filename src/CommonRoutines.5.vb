@@ -61,8 +61,8 @@ Partial Module CommonRoutines
     End Sub
 
     ''' <summary>
-    ''' Adds each non-empty supplier value only if no "S" entry with the same text exists. The match
-    ''' is on text alone, so a text seen in list 1 is not added again for list 2.
+    ''' Adds each non-empty supplier value only if no "S" entry with the same text and list number
+    ''' exists, so a text seen in list 1 is still added for list 2.
     ''' </summary>
     Sub UpdateSupplierCustomlists(ByRef sX1 As String, sX2 As String, sX3 As String, sXA1 As String, sXA2 As String,
                                   sXA3 As String)
@@ -76,7 +76,7 @@ Partial Module CommonRoutines
             If sX = "" Then Continue For
             N = 0
             For J = 1 To TotListSub
-                If CustomListType(J) = "S" And CustomListText(J) = sX Then
+                If CustomListType(J) = "S" And CustomListNbr(J) = I And CustomListText(J) = sX Then
                     N = J
                     Exit For
                 End If
