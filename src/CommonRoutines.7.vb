@@ -103,7 +103,8 @@ Partial Module CommonRoutines
             End While
 
         Catch ex As Exception
-            sX = "No Customers found"
+            ReadingDBase.Close()
+            sX = "No Customers found" & vbCrLf & SelreliaExceptionInterpreter.InterpretMYOBException(ex)
             iMsgR = MsgBox(sX, MsgBoxStyle.OkOnly)
             Okay = False
             Exit Sub
@@ -298,6 +299,7 @@ Partial Module CommonRoutines
                 If EscapeKeyPressed Then Exit For  ' allow escape
             End If
         Next
+        If RecCount = 0 Then ReadingDBase.Close()
 
         If ProgressShowing Then
             Progress.Close()
