@@ -773,7 +773,7 @@ Module Module1
         ' below.
         sRightCol = "D"         'was H
         MergeCols = "BD"    'was CL
-        XLWS.ResetAllPageBreaks()
+        If Not SomethingPrinted Then XLWS.ResetAllPageBreaks()
         ' Turns a single column letter into the number of the next column. For "D", Asc 68 minus
         ' 64 is 4, plus 1 gives column 5 (E).
         N = Asc(sRightCol) - 64 + 1

@@ -630,7 +630,7 @@ Private Sub DoNewPage()
     HdgText2 = ""
     MergeCols = "CF"
 
-    XLWS.ResetAllPageBreaks()
+    If Not SomethingPrinted Then XLWS.ResetAllPageBreaks()
     ' This is the column number just right of the last used column. For example, sRightCol "F"
     ' gives 70 - 64 + 1 = 7. It only works while sRightCol is a single letter.
     N = Asc(sRightCol) - 64 + 1

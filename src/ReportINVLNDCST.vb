@@ -1189,8 +1189,8 @@ Report_INVLNDCST_280:
         HdgText2 = ""
         sRightCol = "D"
         MergeCols = "BD"
-        '   reset the page breaks
-        XLWS.ResetAllPageBreaks()
+        '   reset the page breaks before anything is printed
+        If Not SomethingPrinted Then XLWS.ResetAllPageBreaks()
         '   insert a vertical page break
         N = Asc(sRightCol) - 64 + 1
         XLWS.VPageBreaks.Add(XLWS.Cells(XLRow, N))

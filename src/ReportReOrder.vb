@@ -944,7 +944,7 @@ Module ReportReOrder
         'MERGECOLS = THE MERGES THAT ARE UNDER EG "Credit" OR "Debit"
         '---------------------------------------------------------------
 
-        XLWS.ResetAllPageBreaks()
+        If Not SomethingPrinted Then XLWS.ResetAllPageBreaks()
         ' With sRightCol "N", Asc gives 78, so N = 78 - 64 + 1 = 15. The vertical break falls
         ' before column O and keeps A to N together.
         N = Asc(sRightCol) - 64 + 1                  'RIGHT COL MOST TIMES = "L" 12TH COL

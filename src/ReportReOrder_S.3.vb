@@ -13,7 +13,7 @@ Partial Module ReportReOrder_S
             HdgText2 = "Consumed Items Only"
         End If
         MergeCols = "FI"
-        XLWS.ResetAllPageBreaks()
+        If Not SomethingPrinted Then XLWS.ResetAllPageBreaks()
         ' Turns a single-letter column into the number of the next column, so the page breaks just
         ' right of the report. For example, "I" gives 73 - 64 + 1 = 10.
         N = Asc(sRightCol) - 64 + 1

@@ -968,7 +968,7 @@ Module SaleByCustSPModule
         End If
         XLCol = 1
 
-        XLWS.ResetAllPageBreaks()
+        If Not SomethingPrinted Then XLWS.ResetAllPageBreaks()
         XLWS.VPageBreaks.Add(XLWS.Cells(52, 14))
 
         ' Fits the sheet to one page wide with any number of pages tall.
