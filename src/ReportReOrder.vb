@@ -747,10 +747,9 @@ Module ReportReOrder
 
     Public Sub SetStartDates()
 
-        ' Today is read as text and picked apart by position: characters 4-5 give the month, 7-10
-        ' the four-digit year and 9-10 the two-digit year. This only holds when the short date
-        ' format is dd/mm/yyyy.
-        sTxt = Today '= current date
+        ' Today is written as dd/MM/yyyy text and picked apart by position: characters 4-5 give
+        ' the month, 7-10 the four-digit year and 9-10 the two-digit year.
+        sTxt = Today.ToString("dd/MM/yyyy") '= current date
         '================================================================
         '   FROM/TO DATES FOR LAST YEAR AND LAST MONTH
 
@@ -782,7 +781,7 @@ Module ReportReOrder
         DD = 1      'FIRST DAY OF THE MONTH
         ' Day 1 minus 365 steps back from the first of the current month. A run on 15/09/2017
         ' gives 01/09/2016. When the span holds a 29 February it lands one day later.
-        sFromDate = DateSerial(YY, MM, DD - 365)
+        sFromDate = DateSerial(YY, MM, DD - 365).ToString("dd/MM/yyyy")
         '----------------------------------------
         'SET END DATE
         '----------------------------------------
@@ -791,7 +790,7 @@ Module ReportReOrder
         DD = 1
         ' Day 0 of the current month is the last day of last month, so a run in September 2017
         ' gives 31/08/2017. The current, part-finished month is never in the sales range.
-        sToDate = DateSerial(YY, MM, DD - 1)
+        sToDate = DateSerial(YY, MM, DD - 1).ToString("dd/MM/yyyy")
 
         '---------------------------------------------------
         '   FROM AND TO DATES FOR LAST FINANCIAL YEAR
@@ -852,7 +851,7 @@ Module ReportReOrder
         '-----------------------------------------------------------------
         '   THE DAY AFTER THE CHECK TO DATE 
         '-----------------------------------------------------------------
-        sX = DateSerial(YY, MM, DD + 1)
+        sX = DateSerial(YY, MM, DD + 1).ToString("dd/MM/yyyy")
         ' The day after the month end rolls into the next month: DateSerial(2017, 8, 32) is
         ' 01/09/2017. It is rewritten as "2017-09-01" by taking year, month and day from their
         ' dd/mm/yyyy positions.
@@ -876,7 +875,7 @@ Module ReportReOrder
         ' NbrMonths is fixed at 12, so N is 0 and the from date is only reformatted: 01/09/2016
         ' becomes "2016-09-01" for the API filter.
         N = 12 - NbrMonths
-        sX = DateSerial(YY, MM + N, DD)
+        sX = DateSerial(YY, MM + N, DD).ToString("dd/MM/yyyy")
         sYY = Mid(sX, 7, 4)
         sMM = Mid(sX, 4, 2)
         sDD = Mid(sX, 1, 2)
@@ -888,14 +887,14 @@ Module ReportReOrder
         '=================================================================================================
         If DateSetFlag = "SALES" Or DateSetFlag = "BUILT" Then 'ALWAYS DO TO TODAY UNLESS ITS ORDERS  
             '=================================================================================================
-            sX = Today
+            sX = Today.ToString("dd/MM/yyyy")
             sYY = Mid(sX, 7, 4)
             sMM = Mid(sX, 4, 2)
             sDD = Mid(sX, 1, 2)
             YY = Val(sYY)
             MM = Val(sMM)
             DD = 1
-            sX = DateSerial(YY, MM, DD - 1)         'END OF LAST MONTH
+            sX = DateSerial(YY, MM, DD - 1).ToString("dd/MM/yyyy")         'END OF LAST MONTH
             sYY = Mid(sX, 7, 4)
             sMM = Mid(sX, 4, 2)
             sDD = Mid(sX, 1, 2)
@@ -917,7 +916,7 @@ Module ReportReOrder
             N = 12
             ' For orders the range runs 12 months past the sales end date, so 31/08/2017 gives
             ' "2018-08-31".
-            sX = DateSerial(YY, MM + N, DD)
+            sX = DateSerial(YY, MM + N, DD).ToString("dd/MM/yyyy")
             sYY = Mid(sX, 7, 4)
             sMM = Mid(sX, 4, 2)
             sDD = Mid(sX, 1, 2)

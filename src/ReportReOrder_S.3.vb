@@ -55,9 +55,8 @@ Partial Module ReportReOrder_S
         ReDim LocnThreeMthDemand(TotLocnSub)
         ReDim SixMthsTot(TotLocnSub)
         ReDim ThreeMthsTot(TotLocnSub)
-        sX = CStr(Today)
-        ' Takes characters 4 and 5 of today's date text as the month, so this relies on a
-        ' day-first short date format such as dd/mm/yyyy.
+        sX = Today.ToString("dd/MM/yyyy")
+        ' Takes characters 4 and 5 of today's date as dd/MM/yyyy text as the month.
         ThisMM = Val(Mid(sX, 4, 2))
         For CrtSub = 1 To TotMthSalesSub
             If MonthSalesItemSub(CrtSub) = Itemsub Then
