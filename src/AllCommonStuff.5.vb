@@ -221,11 +221,12 @@ Partial Module AllCommonStuff
         AcSub = 0
 
         If AccountsLoadedByID Then
-            ' When AccountsLoadedByID is set, a binary search is used; otherwise a linear scan of
-            ' entries 1 to TotAcSub. The parentheses pass a copy, so the search cannot change the
-            ' caller's code.
+            ' When AccountsLoadedByID is set, a binary search is tried first; a linear scan of
+            ' entries 1 to TotAcSub finds any code that it misses. The parentheses pass a copy, so
+            ' the search cannot change the caller's code.
             AcSub = BinarySearch(DataTransfer.AcCode, (sCrtAcCode), TotAcSub)
-        Else
+        End If
+        If AcSub <= 0 Then
             For I = 1 To TotAcSub
                 If DataTransfer.AcCode(I) = sCrtAcCode Then
                     AcSub = I
