@@ -45,4 +45,12 @@ Public Class SALEORDTests
         RunReport(Months(1, 2026, 1, 2026), Status(False, "01 - Main Warehouse"))
         Assert.Equal({"No Item Sales found in the date range specified "}, Messages)
     End Sub
+
+    <Fact>
+    Public Sub SaleOrderStatusWithTheLocationBoxClearedWritesAnEmptyWorkbook()
+        ResetData()
+        ' No order stands at no location, so nothing is listed.
+        RunReport(Months(10, 2026, 12, 2026), Status(False, ""), SaveAs("SaleOrdNoLocn"))
+        Assert.Empty(SheetRows("SaleOrdNoLocn").Where(Function(r) r <> ""))
+    End Sub
 End Class

@@ -120,4 +120,27 @@ Public Class SHIPRCDTests
         Assert.Equal({"The Shipping Record file ShipNoHeadings.xlsx does not have valid headings." & vbNewLine & " " & vbNewLine,
                       "No Shipping Records found "}, Messages.ToArray())
     End Sub
+
+    <Fact>
+    Public Sub ShippingRecordsReadsOnPastSingleBlankRowsBetweenShipments()
+        ResetData()
+        ' A blank row after each shipment's block puts SH-201 after the third gap.
+        Dim file = MakeShippingRecords("ShipGaps")
+        Using pkg As New ExcelPackage(New FileInfo(file))
+            For Each r In {10, 8, 5}
+                pkg.Workbook.Worksheets(1).InsertRow(r, 1)
+            Next
+            pkg.Save()
+        End Using
+        Dim answers = Options(False, False, True).ToList()
+        answers.AddRange(ChooseShippingFile(file))
+        answers.AddRange({Months(12, 2026, 12, 2026), TickAll("FilterTickBoxes"), SaveAs("ShipRcdGaps")})
+        RunJob(Sub(main) main.MnuRptShipStatus.PerformClick(), answers.ToArray())
+        Dim rows = SheetRows("ShipRcdGaps")
+        Dim first = RowAt(rows, "Shipping Company|Consignment No|Container No|Vessel Name|Voyage No|Total|Type")
+        Assert.Equal({"SH-201|02/12/2026|Tom Reid|Wellington Trade Centre Ltd|Loading|Wellington|18/12/2026|Mainfreight|CN-6001|MFTU5550001|Truck 12|80N|0.00",
+                      "SH-101|04/12/2026|Ann Lee|Pacific Metalworks Inc|In Transit|Auckland|20/01/2027|Maersk Line|CN-5501|MSKU1234567|Maersk Elba|612E|7858.48|ORDER",
+                      "SH-102|08/12/2026|Tom Reid|Kiwi Textiles Ltd|Booked|Lyttelton|05/02/2027|ANL|CN-5502|ANLU7654321|ANL Wangaratta|77S|3515.00|BILL"},
+                     rows.Skip(first + 1).Where(Function(r) r <> "").ToArray())
+    End Sub
 End Class
