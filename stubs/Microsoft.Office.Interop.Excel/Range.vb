@@ -74,6 +74,9 @@ Namespace Microsoft.Office.Interop.Excel
                 Dim Cell = XL
                 If Cell.Formula <> "" Then Cell.Calculate()
                 Dim V = Cell.Value
+                ' Excel gives an error value such as #DIV/0! as its error code, &H800A0000 plus the
+                ' xlErr number (#DIV/0! is 2007).
+                If TypeOf V Is OfficeOpenXml.ExcelErrorValue Then Return &H800A0000 + ErrorNumbers(CType(V, OfficeOpenXml.ExcelErrorValue).Type)
                 ' Excel gives a number in a date format as a Date, and every other number as a Double.
                 If IsNumeric(V) AndAlso Not TypeOf V Is String AndAlso Not TypeOf V Is Boolean Then
                     If IsDateFormat(Cell.Style.Numberformat.Format) Then Return DateTime.FromOADate(CDbl(V))
@@ -110,6 +113,11 @@ Namespace Microsoft.Office.Interop.Excel
                 If Format IsNot Nothing AndAlso Cell.Style.Numberformat.Format = "General" Then Cell.Style.Numberformat.Format = Format
             End Set
         End Property
+
+        Private Shared ReadOnly ErrorNumbers As New Dictionary(Of OfficeOpenXml.eErrorType, Integer) From {
+            {OfficeOpenXml.eErrorType.Null, 2000}, {OfficeOpenXml.eErrorType.Div0, 2007}, {OfficeOpenXml.eErrorType.Value, 2015},
+            {OfficeOpenXml.eErrorType.Ref, 2023}, {OfficeOpenXml.eErrorType.Name, 2029}, {OfficeOpenXml.eErrorType.Num, 2036},
+            {OfficeOpenXml.eErrorType.NA, 2042}}
 
         Private Shared Function IsDateFormat(Format As String) As Boolean
             Dim F = Regex.Replace(Format.ToLowerInvariant(), "\[[^\]]*\]|""[^""]*""|\\.", "")
