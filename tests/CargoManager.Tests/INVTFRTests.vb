@@ -68,4 +68,28 @@ Public Class INVTFRTests
                       "",
                       "Note: Selected Supplier: Sunshine Coast Foods Pty Ltd"}, rows.Skip(first + 2).Take(6).ToArray())
     End Sub
+
+    <Fact>
+    Public Sub TheTransferSummaryStartsWithTheMonthsKeptInTheSettings()
+        ResetData()
+        IO.File.AppendAllText(IO.Path.Combine(Folder, "CargoSettings.Ini"), "StockSaleMonths=3" & vbCrLf)
+        RunJob(Sub(main) main.MnuRptInvTransfer.PerformClick(),
+               Months(10, 2026, 12, 2026),
+               Dialog("FilterTransferBill", Sub(f)
+                                                Dim o = CType(f, FilterTransferBill)
+                                                o.OptTransfer.Checked = True
+                                                o.OptNotSuppl.Checked = True
+                                                o.OptSortItem.Checked = True
+                                                o.OptLocn.Checked = True
+                                                o.CmbFromLocn.SelectedIndex = o.CmbFromLocn.FindStringExact("Main Warehouse")
+                                                o.CmbToLocn.SelectedIndex = o.CmbToLocn.FindStringExact("Wellington Depot")
+                                                f.BeginInvoke(Sub() Click(f, "Exit_Renamed"))
+                                            End Sub),
+               SaveAs("InvTfrKept"))
+        Dim rows = SheetRows("InvTfrKept")
+        Dim first = RowAt(rows, "Code|Item|Description|Supplier|Sales|Quantity|Report|Monthly|On Hand|Required|Measure|Required|Quantity||Cost|On Hand|Quantity")
+        ' The same 3 months' figures as when the 3 months are chosen in the dialog.
+        Assert.Equal({"|FD-300|Macadamia Nuts 1kg (Ctn 10)|Sunshine Coast Foods Pty Ltd|1820.00|7.00|3.00|2.00|5.00|3.00|Each|1.00|1.00||150.00|18.00",
+                      "|FD-310|Roasted Coffee Beans 1kg (Ctn 6)|Sunshine Coast Foods Pty Ltd|1050.00|6.00|3.00|2.00|4.00|3.00|Each|2.00|1.00||96.00|14.00"}, rows.Skip(first + 2).Take(2).ToArray())
+    End Sub
 End Class

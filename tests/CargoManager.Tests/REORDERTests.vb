@@ -118,4 +118,27 @@ Public Class REORDERTests
         ' TX-200: 54 short at 02 against 28.44 and 12 over at 01 and 11; TX-210 is over in total.
         Assert.Equal({"TX-200   Cotton Canvas Roll 50m"}, offered)
     End Sub
+
+    <Fact>
+    Public Sub TheActiveFormReOrdersAnItemWhoseBuyingUnitHoldsNoItems()
+        ResetData()
+        ' TX-210's buying unit holds 0 items.
+        Dim data = Path.Combine(Folder, "CompanyFiles", "CargoSample.json")
+        Dim text = File.ReadAllText(data)
+        Dim at = text.IndexOf("""ItemsPerBuyingUnit"":1", text.IndexOf("""Number"":""TX-210"",""Name"""))
+        File.WriteAllText(data, text.Remove(at, 22).Insert(at, """ItemsPerBuyingUnit"":0"))
+        RunActiveForm(
+            Dialog("FilterReOrderSingle", Sub(f)
+                                              CType(f, FilterReOrderSingle).ChkAllItems.Checked = True
+                                              Click(f, "CmdOK")
+                                          End Sub),
+            Dialog("FilterTickBoxes", Tick("Kiwi")),
+            Reply(DialogResult.Yes),
+            TickAll("FilterTickBoxes"),
+            SaveAs("ReOrderZero"))
+        Using pkg As New OfficeOpenXml.ExcelPackage(New FileInfo(Path.Combine(Folder, "ReOrderZero.XLSX")))
+            Dim ws = pkg.Workbook.Worksheets("ReOrder Report")
+            Assert.Equal({"TX-200", "TX-210"}, Enumerable.Range(1, ws.Dimension.End.Row).Select(Function(r) ws.Cells("A" & r).Text).Where(Function(a) a Like "??-###").ToArray())
+        End Using
+    End Sub
 End Class
