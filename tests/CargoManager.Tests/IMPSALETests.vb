@@ -153,4 +153,17 @@ Public Class IMPSALETests
         Assert.Equal({"3361.50", "19.00"}, sold("HW-100"))
         Assert.Equal({"636.00", "9.00"}, sold("TX-200"))
     End Sub
+
+    <Fact>
+    Public Sub LeavingTheSalesDateBlankEndsTheImportWithoutPostingAnything()
+        ResetData()
+        Dim file = SalesBook("PriorSales", "CUSTOMER:|AKLHW", "HW-100|1|2|3")
+        Dim invoices = Records("ItemInvoice").Count
+        Dim adjustments = Records("InventoryAdjustment").Count
+        RunJob(Sub(main) main.MnuTooImportSales.PerformClick(),
+               {Locations("01")}.Concat(ImportOptions(True, file)).Concat({Typed("wlg"), Typed("")}).ToArray())
+        Assert.Equal({"All good!"}, Messages.ToArray())
+        Assert.Equal(invoices, Records("ItemInvoice").Count)
+        Assert.Equal(adjustments, Records("InventoryAdjustment").Count)
+    End Sub
 End Class

@@ -135,4 +135,18 @@ Public Class ITSCITTests
                   TickAll("FilterTickBoxes"))
         Assert.Contains("Sorry, no sales found in the date range ", Messages)
     End Sub
+
+    <Fact>
+    Public Sub LeavingOutTheShippingAddressOfTheLastSaleStillReportsTheOthers()
+        ' Ship-to names are listed from the sale lines read first; Wellington's are the last of them.
+        RunReport(Months(10, 2026, 12, 2026),
+                  Options(Sub(o) o.ChkShipAddr.Checked = True),
+                  TickAllBut("Wellington"),
+                  TickAll("FilterTickBoxes"),
+                  SaveAs("ItsCitNoWellington"))
+        Assert.DoesNotContain(Messages, Function(m) m.StartsWith("No entries found"))
+        Dim rows = SheetRows("ItsCitNoWellington")
+        Assert.Contains("Total Auckland Hardware Supplies Ltd|||4943.50|2455.00|2488.50|1.01|25.00|98.20", rows)
+        Assert.DoesNotContain(rows, Function(r) r.StartsWith("Wellington"))
+    End Sub
 End Class
