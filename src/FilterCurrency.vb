@@ -65,7 +65,7 @@ Public Class FilterCurrency
             Close()
         End If
         If e.KeyCode = Keys.F1 Then
-            HtmlHelp(0, HelpFileName, &HF, HelpContextID)
+            HtmlHelp(0, HelpFileName, HH_HELP_CONTEXT, HelpContextID)
         End If
     End Sub
 End Class

@@ -258,7 +258,7 @@ ExitHere:
             Me.Close()
         End If
         If e.KeyCode = System.Windows.Forms.Keys.F1 Then
-            Call HtmlHelp(0, HelpFileName, 15, HelpContextID)
+            Call HtmlHelp(0, HelpFileName, HH_HELP_CONTEXT, HelpContextID)
         End If
     End Sub
 

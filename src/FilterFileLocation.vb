@@ -54,7 +54,7 @@ Public Class FilterFileLocation
         If e.KeyCode = Keys.F1 Then
             ' HelpContextID is assigned first because HtmlHelp reads it.
             Call My.Forms.Main_Form.AssignHelpID(HelpContextID)
-            Call HtmlHelp(0, HelpFileName, 15, HelpContextID)
+            Call HtmlHelp(0, HelpFileName, HH_HELP_CONTEXT, HelpContextID)
         End If
     End Sub
 

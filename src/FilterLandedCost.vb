@@ -56,6 +56,6 @@ Public Class FilterLandedCost
 
     Private Sub FilterLandedCost_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.Escape Then Me.Close()
-        If e.KeyCode = Keys.F1 Then HtmlHelp(0, HelpFileName, 15, HelpContextID)
+        If e.KeyCode = Keys.F1 Then HtmlHelp(0, HelpFileName, HH_HELP_CONTEXT, HelpContextID)
     End Sub
 End Class

@@ -70,7 +70,7 @@ Public Class FilterSaleOrderStatus
 
         If e.KeyCode = Keys.F1 Then
             Main_Form.AssignHelpID(HelpContextID)
-            HtmlHelp(0, HelpFileName, 15, HelpContextID)
+            HtmlHelp(0, HelpFileName, HH_HELP_CONTEXT, HelpContextID)
         End If
     End Sub
 End Class

@@ -81,7 +81,7 @@ Partial Public Class FilterShipItems
         End If
         If KeyCode = System.Windows.Forms.Keys.F1 Then
             Main_Form.AssignHelpID(HelpContextID)
-            Call HtmlHelp(0, HelpFileName, 15, HelpContextID)
+            Call HtmlHelp(0, HelpFileName, HH_HELP_CONTEXT, HelpContextID)
         End If
 
     End Sub

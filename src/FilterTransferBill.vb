@@ -533,7 +533,7 @@ Public Class FilterTransferBill
 
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F1 Then
             Main_Form.AssignHelpID(HelpContextID)
-            HtmlHelp(0, HelpFileName, 15, HelpContextID)
+            HtmlHelp(0, HelpFileName, HH_HELP_CONTEXT, HelpContextID)
         End If
     End Sub
 End Class

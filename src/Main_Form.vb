@@ -13,7 +13,7 @@ Partial Public Class Main_Form
     Private Delegate Sub ThreadFinishedDelegate()
     Private Delegate Sub ShowCompanyDelegate(ByVal Name As String)
     ''' <summary>
-    ''' Binds the ANSI entry point of the Windows HTML Help control. Callers pass command 15, the
+    ''' Binds the ANSI entry point of the Windows HTML Help control. Callers pass HH_HELP_CONTEXT (15), the
     ''' context-ID request, with dwData carrying the topic number. A caller handle of 0 gives the
     ''' help window no owner.
     ''' </summary>
@@ -104,7 +104,7 @@ Partial Public Class Main_Form
 
         ' With no settings file, help opens at the start topic before any connection is tried.
         If NoIniFile Then
-            Call HtmlHelp(0, HelpFileName, 15, HelpContextID)
+            Call HtmlHelp(0, HelpFileName, HH_HELP_CONTEXT, HelpContextID)
         End If
 
 
@@ -377,7 +377,7 @@ Partial Public Class Main_Form
             On Error Resume Next
 
             HelpContextID = 1000
-            HtmlHelp(0, HelpFileName, 15, HelpContextID)
+            HtmlHelp(0, HelpFileName, HH_HELP_CONTEXT, HelpContextID)
             If Err.Number Then
                 MsgBox(Err.Description)
             End If
@@ -836,7 +836,7 @@ Partial Public Class Main_Form
                 iMsgR = MsgBox("Notes are not available for this report")
             Else
                 sHelpFileName = FixPath(My.Application.Info.DirectoryPath) & "CargoHelp.CHM"
-                Call HtmlHelp(0, sHelpFileName, 15, HelpContextID)
+                Call HtmlHelp(0, sHelpFileName, HH_HELP_CONTEXT, HelpContextID)
 
             End If
         End If
@@ -863,7 +863,7 @@ Partial Public Class Main_Form
                 Dim sSampleFileName As String
                 ' Samples open CargoReports.CHM, while notes open CargoHelp.CHM.
                 sSampleFileName = FixPath(My.Application.Info.DirectoryPath) & "CargoReports.CHM"
-                Call HtmlHelp(0, sSampleFileName, 15, SampleContextID)
+                Call HtmlHelp(0, sSampleFileName, HH_HELP_CONTEXT, SampleContextID)
 
             End If
         End If
@@ -887,7 +887,7 @@ Partial Public Class Main_Form
                 iMsgR = MsgBox("Notes are not available for this feature")
             Else
                 sHelpFileName = FixPath(My.Application.Info.DirectoryPath) & "CargoHelp.CHM"
-                Call HtmlHelp(0, sHelpFileName, 15, HelpContextID)
+                Call HtmlHelp(0, sHelpFileName, HH_HELP_CONTEXT, HelpContextID)
 
             End If
         End If
@@ -913,7 +913,7 @@ Partial Public Class Main_Form
             Else
                 Dim sSampleFileName As String
                 sSampleFileName = FixPath(My.Application.Info.DirectoryPath) & "CargoHelp.CHM"
-                Call HtmlHelp(0, sSampleFileName, 15, SampleContextID)
+                Call HtmlHelp(0, sSampleFileName, HH_HELP_CONTEXT, SampleContextID)
 
             End If
         End If
@@ -1150,7 +1150,7 @@ Partial Public Class Main_Form
 
             HelpContextID = 1100
             ' F1 always opens topic 1100 and leaves HelpContextID set to it.
-            HtmlHelp(0, HelpFileName, 15, HelpContextID)
+            HtmlHelp(0, HelpFileName, HH_HELP_CONTEXT, HelpContextID)
 
 
         End If
