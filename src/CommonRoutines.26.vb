@@ -122,12 +122,10 @@ Partial Module CommonRoutines
         ' message box.
         Using reader As New StreamReader(request.GetResponse.GetResponseStream)
             Try
-                Dim ratesObject = Newtonsoft.Json.JsonConvert.DeserializeObject(reader.ReadToEnd)
+                Dim ratesObject As Newtonsoft.Json.Linq.JObject = Newtonsoft.Json.JsonConvert.DeserializeObject(reader.ReadToEnd)
                 ' The response is expected to look like {"rates": {"<code>": number}}.
-                Dim zzrates As Newtonsoft.Json.Linq.JObject = ratesObject
-                Dim rates As Newtonsoft.Json.Linq.JObject = zzrates.GetValue("rates")
-                Dim p2 As Decimal = rates.GetValue(RequestedCurrency.ToString)
-                Return p2
+                Dim rates As Newtonsoft.Json.Linq.JObject = ratesObject.GetValue("rates")
+                Return rates.GetValue(RequestedCurrency.ToString)
             Catch ex As Exception
                 sTxt = "There is a problem obtaining todays exchange rate for " & RequestedCurrency
                 N = MsgBox(sTxt, vbOK, "Same Currency")

@@ -294,7 +294,6 @@ Partial Module CommonRoutines
                         IDFDescr(N) = sX2
                     End If
                 Catch ex As Exception
-                    Dim bb = ex
                 End Try
             Next
 
@@ -409,7 +408,6 @@ Partial Module CommonRoutines
                         IDFDescr(N) = sX2
                     End If
                 Catch ex As Exception
-                    Dim bb = ex
                 End Try
             Next
             RecCount += 1

@@ -56,7 +56,7 @@ Partial Module NewTableTrans
         If Not TaxCodesRead Then ReadTaxCodes(TotLinkedTaxSub)
 
         For iAc = 1 To TotAcSub
-            If Convert.ToString(AcUID(iAc)) = sCrtAcUID Then
+            If AcUID(iAc) = sCrtAcUID Then
                 For iTax = 1 To TotLinkedTaxSub
                     If AcCode(iAc) = LinkedGSTCollectedAcCode(iTax) Or AcCode(iAc) = LinkedGSTPaidAcCode(iTax) Then
                         GSTAccount = -1

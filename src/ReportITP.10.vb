@@ -194,7 +194,7 @@ Partial Module ReportITP
         PrepareFigs(FmtStr, FmtDecimals, FmtLen, NbrWdth, FmtDlsn, "", FmtBrktFound)
         sTUnits = FmtStr
 
-        If TSales <> 0 And TUnits <> 0 Then AmtX = CDbl(TSales) / TUnits Else AmtX = 0.0
+        If TSales <> 0 And TUnits <> 0 Then AmtX = TSales / TUnits Else AmtX = 0.0
         Roundup(AmtX, 2)
         FmtStr = AmtX
         PrepareFigs(FmtStr, FmtDecimals, FmtLen, NbrWdth, FmtDlsn, "", FmtBrktFound)
@@ -202,9 +202,9 @@ Partial Module ReportITP
 
         AmtX = 0.0
         If DeductionFormat Then
-            If TSales <> 0 And TUnits <> 0 Then AmtX = CDbl(TSales - TCost) / TUnits
+            If TSales <> 0 And TUnits <> 0 Then AmtX = (TSales - TCost) / TUnits
         Else
-            If TCost <> 0 And TUnits <> 0 Then AmtX = CDbl(TCost) / TUnits
+            If TCost <> 0 And TUnits <> 0 Then AmtX = TCost / TUnits
         End If
         Roundup(AmtX, 2)
         FmtStr = AmtX
