@@ -1,5 +1,6 @@
 Imports System.Globalization
 Imports System.IO
+Imports Newtonsoft.Json.Linq
 Imports OfficeOpenXml
 
 Public Class SALECRYTests
@@ -24,6 +25,26 @@ Public Class SALECRYTests
         Assert.True(at("||Total NZD|11193.50|11193.50") < at("USD - US Dollar"))
         Assert.True(at("USD - US Dollar") < at("|00000106|Island Traders LLC|1385.00|2347.46"))
         Assert.True(at("||Total USD|1385.00|2347.46") < at("||Total in Local Currency||13540.96"))
+        Assert.Equal(7 + 1, rows.Where(Function(r) r Like "*|000001##|*").Count())
+    End Sub
+
+    <Fact>
+    Public Sub SalesByCurrencyReadsACustomerCardWithoutNotes()
+        ResetData()
+        Dim data = Path.Combine(Folder, "CompanyFiles", "CargoSample.json")
+        Dim doc = JObject.Parse(File.ReadAllText(data))
+        doc("Records")("Customer").Single(Function(c) CStr(c("DisplayID")) = "WLGTC")("Notes") = JValue.CreateNull()
+        File.WriteAllText(data, doc.ToString())
+        RunJob(Sub(main) main.MnuRptSalesCurrency.PerformClick(),
+               Months(10, 2026, 12, 2026),
+               Dialog("FilterCurrency", Sub(f)
+                                            CType(f, FilterCurrency).CmbCurr.SelectedIndex = 0
+                                            Click(f, "Exit_Renamed")
+                                        End Sub),
+               TickAll("FilterTickBoxes"),
+               SaveAs("SaleCryNoNotes"))
+        Dim rows = SheetRows("SaleCryNoNotes")
+        Assert.True(RowAt(rows, "||Total NZD|11193.50|11193.50") < RowAt(rows, "||Total in Local Currency||13540.96"))
         Assert.Equal(7 + 1, rows.Where(Function(r) r Like "*|000001##|*").Count())
     End Sub
 End Class

@@ -1,3 +1,6 @@
+Imports System.IO
+Imports Newtonsoft.Json.Linq
+
 Public Class SALECSPTests
     ''' <summary>Runs Reports ▸ Sales by Customer (With Salesperson).</summary>
     Private Shared Sub RunReport(ByVal ParamArray answers() As Answer)
@@ -107,5 +110,49 @@ Public Class SALECSPTests
                       "WLGTC|Wellington Trade Centre Ltd|TA-WLGTC|North Island|",
                       "WILSAR|Wilson, Sarah|TA-WILSAR|South Island|"},
                      rows.Skip(first + 2).Take(4).Select(Function(r) String.Join("|", r.Split("|"c).Take(5))).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub ACustomerCardWithNoAddressKeepsItsSales()
+        ResetData()
+        Dim data = Path.Combine(Folder, "CompanyFiles", "CargoSample.json")
+        Dim doc = JObject.Parse(File.ReadAllText(data))
+        doc("Records")("Customer").Single(Function(c) CStr(c("DisplayID")) = "WLGTC")("Addresses") = New JArray()
+        File.WriteAllText(data, doc.ToString())
+        RunReport(Months(10, 2026, 12, 2026), Filter(False, " All Salespersons", False), ToExcel,
+                  Reply(DialogResult.Yes), SaveAs("SaleCspNoAddress"))
+        Dim rows = SheetRows("SaleCspNoAddress")
+        Dim first = RowAt(rows, "|Salesperson|Sales|COS|GP Value|GP %|Rebate|Adjusted Sales|Adjusted GP$|Adjusted GP%|Comm Rate|Commission|Budgeted Sales|Budgeted GP%|Budget Variance")
+        Assert.Equal({"WLGTC|Wellington Trade Centre Ltd|TA-WLGTC|||Tom Brown|5066.00|2106.00|2960.00|0.58|0.00|5066.00|2960.00|0.58|||0.00|0.00|5066.00",
+                      "WILSAR|Wilson, Sarah|TA-WILSAR|||Jane Smith|334.00|181.00|153.00|0.46|0.00|334.00|153.00|0.46|||0.00|0.00|334.00",
+                      "||||||13540.96|5912.00|7628.96|0.56|0.00|13540.96||0.56||0.00|42000.00|0.31|-28459.04"}, rows.Skip(first + 4).Take(3).Select(AddressOf WithoutLists).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub WithNoEmployeeCardsTheFilterOpensAndTheReportIsWritten()
+        ResetData()
+        Dim data = Path.Combine(Folder, "CompanyFiles", "CargoSample.json")
+        Dim doc = JObject.Parse(File.ReadAllText(data))
+        doc("Records")("Employee") = New JArray()
+        File.WriteAllText(data, doc.ToString())
+        RunReport(Months(10, 2026, 12, 2026), Filter(False, " All Salespersons", False), ToExcel,
+                  Reply(DialogResult.Yes), SaveAs("SaleCspNoEmployees"))
+        Assert.StartsWith("Total Sales = 13540.96" & vbNewLine, Messages(0))
+        Dim rows = SheetRows("SaleCspNoEmployees")
+        Dim first = RowAt(rows, "|Salesperson|Sales|COS|GP Value|GP %|Rebate|Adjusted Sales|Adjusted GP$|Adjusted GP%|Comm Rate|Commission|Budgeted Sales|Budgeted GP%|Budget Variance")
+        Assert.Equal("||||||13540.96|5912.00|7628.96|0.56|0.00|13540.96||0.56||0.00|42000.00|0.31|-28459.04", WithoutLists(rows(first + 6)))
+    End Sub
+
+    <Fact>
+    Public Sub AWorkbookThatCannotBeSavedIsReportedAndNotOpened()
+        ResetData()
+        Dim ini = Path.Combine(Folder, "CargoSettings.Ini")
+        File.WriteAllText(ini, File.ReadAllText(ini).Replace("LeaveExcelClosed=-1", "LeaveExcelClosed=0"))
+        ' Excel is to show the workbook afterwards, and a folder stands where it would be saved.
+        Directory.CreateDirectory(Path.Combine(Folder, "Blocked.XLSX"))
+        RunReport(Months(10, 2026, 12, 2026), Filter(False, " All Salespersons", False), ToExcel,
+                  Reply(DialogResult.Yes), SaveAs("Blocked"))
+        Assert.Contains(Messages, Function(m) m.StartsWith("An error has occurred - "))
+        Assert.DoesNotContain(Messages, Function(m) m.Contains("file has been created"))
     End Sub
 End Class
