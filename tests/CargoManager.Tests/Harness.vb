@@ -35,6 +35,14 @@ Public Module Harness
         File.Copy(Path.Combine(Folder, "Pristine", "CargoSettings.Ini"), Path.Combine(Folder, "CargoSettings.Ini"), True)
     End Sub
 
+    ''' <summary>Changes the copied company file's records before a run.</summary>
+    Public Sub EditData(ByVal edit As Action(Of Newtonsoft.Json.Linq.JToken))
+        Dim data = Path.Combine(Folder, "CompanyFiles", "CargoSample.json")
+        Dim doc = Newtonsoft.Json.Linq.JObject.Parse(File.ReadAllText(data))
+        edit(doc("Records"))
+        File.WriteAllText(data, doc.ToString())
+    End Sub
+
     ''' <summary>
     ''' Starts the program's main window, runs the job on it, answers the dialogs, and closes it.
     ''' </summary>

@@ -1,5 +1,8 @@
 Public Class INVTFRTests
-    ''' <summary>Answers FilterTransferBill: a transfer between the two locations, with or without choosing a supplier.</summary>
+    ''' <summary>
+    ''' Answers FilterTransferBill: a transfer between the two locations, with or without choosing a supplier;
+    ''' months 0 leaves the months box as the dialog sets it.
+    ''' </summary>
     Private Shared Function Transfer(ByVal fromLocn As String, ByVal toLocn As String, ByVal months As Integer, ByVal bySupplier As Boolean) As Answer
         Return Dialog("FilterTransferBill", Sub(f)
                                                 Dim o = CType(f, FilterTransferBill)
@@ -9,7 +12,7 @@ Public Class INVTFRTests
                                                 o.OptLocn.Checked = True
                                                 o.CmbFromLocn.SelectedIndex = o.CmbFromLocn.FindStringExact(fromLocn)
                                                 o.CmbToLocn.SelectedIndex = o.CmbToLocn.FindStringExact(toLocn)
-                                                o.CmbMths.SelectedIndex = o.CmbMths.FindStringExact(months.ToString().PadLeft(2) & " Months")
+                                                If months > 0 Then o.CmbMths.SelectedIndex = o.CmbMths.FindStringExact(months.ToString().PadLeft(2) & " Months")
                                                 f.BeginInvoke(Sub() Click(f, "Exit_Renamed"))
                                             End Sub)
     End Function
@@ -75,16 +78,7 @@ Public Class INVTFRTests
         IO.File.AppendAllText(IO.Path.Combine(Folder, "CargoSettings.Ini"), "StockSaleMonths=3" & vbCrLf)
         RunJob(Sub(main) main.MnuRptInvTransfer.PerformClick(),
                Months(10, 2026, 12, 2026),
-               Dialog("FilterTransferBill", Sub(f)
-                                                Dim o = CType(f, FilterTransferBill)
-                                                o.OptTransfer.Checked = True
-                                                o.OptNotSuppl.Checked = True
-                                                o.OptSortItem.Checked = True
-                                                o.OptLocn.Checked = True
-                                                o.CmbFromLocn.SelectedIndex = o.CmbFromLocn.FindStringExact("Main Warehouse")
-                                                o.CmbToLocn.SelectedIndex = o.CmbToLocn.FindStringExact("Wellington Depot")
-                                                f.BeginInvoke(Sub() Click(f, "Exit_Renamed"))
-                                            End Sub),
+               Transfer("Main Warehouse", "Wellington Depot", 0, False),
                SaveAs("InvTfrKept"))
         Dim rows = SheetRows("InvTfrKept")
         Dim first = RowAt(rows, "Code|Item|Description|Supplier|Sales|Quantity|Report|Monthly|On Hand|Required|Measure|Required|Quantity||Cost|On Hand|Quantity")

@@ -9,6 +9,14 @@ Public Class REORDERTests
     End Sub
 
     ''' <summary>Chooses the active form in Preferences, then runs Inventory ReOrders and answers its dialogs.</summary>
+    ''' <summary>Answers FilterReOrderSingle with Include All Items ticked.</summary>
+    Private Shared Function AllItems() As Answer
+        Return Dialog("FilterReOrderSingle", Sub(f)
+                                                 CType(f, FilterReOrderSingle).ChkAllItems.Checked = True
+                                                 Click(f, "CmdOK")
+                                             End Sub)
+    End Function
+
     Private Shared Sub RunActiveForm(ByVal ParamArray answers() As Answer)
         RunJob(Sub(main)
                    main.MnuPrefs.PerformClick()
@@ -63,10 +71,7 @@ Public Class REORDERTests
     Public Sub TheActiveFormChosenInPreferencesComputesTheReOrderForOneSupplier()
         ResetData()
         RunActiveForm(
-            Dialog("FilterReOrderSingle", Sub(f)
-                                              CType(f, FilterReOrderSingle).ChkAllItems.Checked = True
-                                              Click(f, "CmdOK")
-                                          End Sub),
+            AllItems(),
             Dialog("FilterTickBoxes", Tick("Kiwi+Pacific")),
             Dialog("FilterTickBoxes", Tick("Kiwi")),
             Reply(DialogResult.Yes),
@@ -123,15 +128,9 @@ Public Class REORDERTests
     Public Sub TheActiveFormReOrdersAnItemWhoseBuyingUnitHoldsNoItems()
         ResetData()
         ' TX-210's buying unit holds 0 items.
-        Dim data = Path.Combine(Folder, "CompanyFiles", "CargoSample.json")
-        Dim text = File.ReadAllText(data)
-        Dim at = text.IndexOf("""ItemsPerBuyingUnit"":1", text.IndexOf("""Number"":""TX-210"",""Name"""))
-        File.WriteAllText(data, text.Remove(at, 22).Insert(at, """ItemsPerBuyingUnit"":0"))
+        EditData(Sub(r) r("Item").Single(Function(i) CStr(i("Number")) = "TX-210")("BuyingDetails")("ItemsPerBuyingUnit") = 0)
         RunActiveForm(
-            Dialog("FilterReOrderSingle", Sub(f)
-                                              CType(f, FilterReOrderSingle).ChkAllItems.Checked = True
-                                              Click(f, "CmdOK")
-                                          End Sub),
+            AllItems(),
             Dialog("FilterTickBoxes", Tick("Kiwi")),
             Reply(DialogResult.Yes),
             TickAll("FilterTickBoxes"),

@@ -4,15 +4,20 @@ Imports Newtonsoft.Json.Linq
 Imports OfficeOpenXml
 
 Public Class SALECRYTests
+    ''' <summary>Answers FilterCurrency with its first entry, all currencies.</summary>
+    Private Shared Function AllCurrencies() As Answer
+        Return Dialog("FilterCurrency", Sub(f)
+                                              CType(f, FilterCurrency).CmbCurr.SelectedIndex = 0
+                                              Click(f, "Exit_Renamed")
+                                          End Sub)
+    End Function
+
     <Fact>
     Public Sub SalesByCurrencyGroupsTheInvoicesByCurrencyAfterRefusingNoTicks()
         ResetData()
         RunJob(Sub(main) main.MnuRptSalesCurrency.PerformClick(),
                Months(10, 2026, 12, 2026),
-               Dialog("FilterCurrency", Sub(f)
-                                            CType(f, FilterCurrency).CmbCurr.SelectedIndex = 0
-                                            Click(f, "Exit_Renamed")
-                                        End Sub),
+               AllCurrencies(),
                NothingTicked(),
                TickAll("FilterTickBoxes"),
                SaveAs("SaleCry"))
@@ -31,16 +36,10 @@ Public Class SALECRYTests
     <Fact>
     Public Sub SalesByCurrencyReadsACustomerCardWithoutNotes()
         ResetData()
-        Dim data = Path.Combine(Folder, "CompanyFiles", "CargoSample.json")
-        Dim doc = JObject.Parse(File.ReadAllText(data))
-        doc("Records")("Customer").Single(Function(c) CStr(c("DisplayID")) = "WLGTC")("Notes") = JValue.CreateNull()
-        File.WriteAllText(data, doc.ToString())
+        EditData(Sub(r) r("Customer").Single(Function(c) CStr(c("DisplayID")) = "WLGTC")("Notes") = JValue.CreateNull())
         RunJob(Sub(main) main.MnuRptSalesCurrency.PerformClick(),
                Months(10, 2026, 12, 2026),
-               Dialog("FilterCurrency", Sub(f)
-                                            CType(f, FilterCurrency).CmbCurr.SelectedIndex = 0
-                                            Click(f, "Exit_Renamed")
-                                        End Sub),
+               AllCurrencies(),
                TickAll("FilterTickBoxes"),
                SaveAs("SaleCryNoNotes"))
         Dim rows = SheetRows("SaleCryNoNotes")

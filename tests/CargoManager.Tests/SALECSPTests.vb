@@ -115,10 +115,7 @@ Public Class SALECSPTests
     <Fact>
     Public Sub ACustomerCardWithNoAddressKeepsItsSales()
         ResetData()
-        Dim data = Path.Combine(Folder, "CompanyFiles", "CargoSample.json")
-        Dim doc = JObject.Parse(File.ReadAllText(data))
-        doc("Records")("Customer").Single(Function(c) CStr(c("DisplayID")) = "WLGTC")("Addresses") = New JArray()
-        File.WriteAllText(data, doc.ToString())
+        EditData(Sub(r) r("Customer").Single(Function(c) CStr(c("DisplayID")) = "WLGTC")("Addresses") = New JArray())
         RunReport(Months(10, 2026, 12, 2026), Filter(False, " All Salespersons", False), ToExcel,
                   Reply(DialogResult.Yes), SaveAs("SaleCspNoAddress"))
         Dim rows = SheetRows("SaleCspNoAddress")
@@ -131,10 +128,7 @@ Public Class SALECSPTests
     <Fact>
     Public Sub WithNoEmployeeCardsTheFilterOpensAndTheReportIsWritten()
         ResetData()
-        Dim data = Path.Combine(Folder, "CompanyFiles", "CargoSample.json")
-        Dim doc = JObject.Parse(File.ReadAllText(data))
-        doc("Records")("Employee") = New JArray()
-        File.WriteAllText(data, doc.ToString())
+        EditData(Sub(r) r("Employee") = New JArray())
         RunReport(Months(10, 2026, 12, 2026), Filter(False, " All Salespersons", False), ToExcel,
                   Reply(DialogResult.Yes), SaveAs("SaleCspNoEmployees"))
         Assert.StartsWith("Total Sales = 13540.96" & vbNewLine, Messages(0))
