@@ -57,7 +57,7 @@ Partial Module CommonRoutines
                 XDec = ZDecSt
                 XExchRate = ZDec
             Else
-                XExchRate = 0
+                XExchRate = 1
             End If
         End If
         ' In the to-local direction the roles swap: the foreign code becomes the base and the home
@@ -99,7 +99,7 @@ Partial Module CommonRoutines
                 Roundup(xRate, ZDecSt)
                 XExchRate = xRate
             Else
-                XExchRate = 0
+                XExchRate = 1
             End If
         End If
     End Sub

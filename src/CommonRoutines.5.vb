@@ -249,11 +249,18 @@ Partial Module CommonRoutines
                                                                                                     APITokens)
 
         Dim CategoryDetails As MYOB.AccountRight.SDK.Contracts.Version2.GeneralLedger.Category
+        Dim AllCatgys As New List(Of MYOB.AccountRight.SDK.Contracts.Version2.GeneralLedger.Category)
 
         Try
-            ' This query asks the service to return categories sorted by DisplayID.
+            ' This query asks the service to return categories sorted by DisplayID, a page at a
+            ' time until no next page link remains.
             sX = "?$orderby=DisplayID"
             APICategoryOutcome = APICategoryService.GetRange(APIDataFile, sX, APICredentials, Nothing)
+            AllCatgys.AddRange(APICategoryOutcome.Items)
+            While APICategoryOutcome.NextPageLink IsNot Nothing
+                APICategoryOutcome = APICategoryService.GetRange(APIDataFile, APICategoryOutcome.NextPageLink.Query, APICredentials, Nothing)
+                AllCatgys.AddRange(APICategoryOutcome.Items)
+            End While
         Catch ex As Exception
             sX = "No Jobs found"
             iMsgR = MsgBox(sX)
@@ -261,7 +268,7 @@ Partial Module CommonRoutines
             Exit Sub
         End Try
 
-        For Each CategoryDetails In APICategoryOutcome.Items
+        For Each CategoryDetails In AllCatgys
 
             TotCatgySub = TotCatgySub + 1
             If TotCatgySub > MaxCatgySub Then

@@ -490,9 +490,9 @@ Module Module1
                 ProgressShowing = True
             End If
 
-            ' With NewPageFlag off, the heading is written once before the first record. With it
-            ' on, detail format starts each record at 474.
-            If SortSub = 1 And Not NewPageFlag Then
+            ' With NewPageFlag off, or in summary format, the heading is written once before the
+            ' first record. With it on, detail format starts each record with its own heading.
+            If SortSub = 1 And (Not NewPageFlag Or SummaryFormat <> 0) Then
                 DoNewPage()
 
             End If
@@ -664,6 +664,7 @@ Module Module1
                     XLWS.Range(XLWS.Cells(XLRow - 1, "A"), XLWS.Cells(XLRow - 1, sRightCol)).Borders(XlBordersIndex.xlEdgeBottom).LineStyle = XlLineStyle.xlContinuous
                     TotV = 0
                     OrderSubTotal = 0
+                    slastOrderNo = ""
                     ' The whole of SortedOrders is scanned for each shipment, and rows belonging
                     ' to other shipments are skipped.
                     For Ordersub = 1 To TotOrderSortSub

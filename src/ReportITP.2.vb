@@ -201,7 +201,7 @@ Partial Module ReportITP
                 XLWS.Cells(XLRow, QtyCol) = "Units"
                 If UseLastCost Then
                     sX = "Last Cost"
-                ElseIf UseLastCost Then
+                ElseIf UseStandardCost Then
                     sX = "Std Cost"
                 Else
                     sX = "Av Cost"

@@ -820,9 +820,7 @@ Module SaleByCustSPModule
         ' The notes section contains forecast figures for month and year-to-date
         Do While True
             N = InStr(sCrtNotes, ",")
-            ' Exit Sub here returns without the GP% averaging at the end of the routine; only Exit
-            ' Do reaches it.
-            If N = 0 Then Exit Sub ' no more Notes to look at
+            If N = 0 Then Exit Do ' no more Notes to look at
             ' A comma within the first three characters leaves no room for a month name, so
             ' parsing stops.
             J = N - 3
@@ -885,16 +883,16 @@ Module SaleByCustSPModule
             MthNbr = K
 
             N = InStr(sCrtNotes, ",") ' find first comma
-            If N = 0 Then Exit Sub
+            If N = 0 Then Exit Do
             sCrtNotes = Mid(sCrtNotes, N + 1) ' get rid of first part of string
             N = InStr(sCrtNotes, ",") ' find next comma
-            If N = 0 Then Exit Sub
+            If N = 0 Then Exit Do
             sX = Left(sCrtNotes, N - 1) ' get the Amount element
             AmtV = Val(sX)
             ' This finds the same comma as the one ending the amount, so the next line drops the
             ' amount and leaves the GP% at the front.
             N = InStr(sCrtNotes, ",") ' find next comma
-            If N = 0 Then Exit Sub
+            If N = 0 Then Exit Do
             sCrtNotes = Mid(sCrtNotes, N + 1) ' get rid of first part of string
             ' Get rest of GP percent
             sX = Mid(sCrtNotes, 1, 1) & Mid(sCrtNotes, 2, 1)

@@ -82,7 +82,7 @@ Public Class ToolCurrencyRate
             iMsgR = MsgBox("Unable to obtain today's exchange rate" & vbCrLf & ex.Message, MsgBoxStyle.OkOnly, "Exchange rate")
             Exit Sub
         End Try
-        ' GetCurrencyRate leaves 0 for the home currency itself, which converts at 1.
+        ' The home currency itself converts at 1.
         Rate = CDec(XExchRate)
         If CurrencyIsLocal Then Rate = 1
         If Rate = 0 Then

@@ -116,14 +116,15 @@ Module ToolPurchOrders
             Exit Sub
         End If
 
-        ' First pass is an exact, case-sensitive match on item code. A single miss stops the whole
-        ' run, so the passes below only see rows whose code already exists.
+        ' First pass matches the item code in any case, or the barcode field that BarCodeFieldNbr
+        ' picks, as the passes below do. A single miss stops the whole run.
         Dim J As Integer = 0
         For OrderSub = 1 To TotOrderSub
             sCrtItemCode = XLBarCode(OrderSub)
             N = 0
             For ItemSub = 1 To TotItemSub
-                If ItemCode(ItemSub) = sCrtItemCode Then
+                If UCase(ItemCode(ItemSub)) = UCase(sCrtItemCode) Or (BarCodeFieldNbr = 1 And ItemField1(ItemSub) = sCrtItemCode) Or _
+                    (BarCodeFieldNbr = 2 And ItemField2(ItemSub) = sCrtItemCode) Or (BarCodeFieldNbr = 3 And ItemField3(ItemSub) = sCrtItemCode) Then
                     N = ItemSub
                     Exit For
                 End If
@@ -293,9 +294,9 @@ Module ToolPurchOrders
             sXSub = LTrim(Str(OrderSub))
             SortSub = SortSub + 1
             SortArray(SortSub) = Space(SortLen)
-            Mid(SortArray(SortSub), 1, 20) = sX
-            ' The row number is written from position 16, over the end of the code, so only the
-            ' first 15 characters of status and code decide the order.
+            Mid(SortArray(SortSub), 1, 15) = sX
+            ' Only the first 15 characters of status and code go in the key, and so decide the
+            ' order; the row number follows from position 16.
             Mid(SortArray(SortSub), 16, 5) = sXSub
         Next
 
@@ -589,6 +590,7 @@ Module ToolPurchOrders
         APIRec.SupplierInvoiceNumber = PO_SupplInvNbr
         APIRec.Date = PO_Date
         APIRec.Comment = PO_Comment
+        APIRec.IsTaxInclusive = GSTInclusiveSetting
 
         If SelectedCatgySub > 0 Then
             APICatgyLink = New GeneralLedger.CategoryLink

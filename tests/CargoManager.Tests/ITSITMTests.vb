@@ -171,4 +171,16 @@ Public Class ITSITMTests
         Assert.True(RowAt(rows, "Wellington Depot") < RowAt(rows, "|||Wellington Trade Centre Ltd|1820.00|1050.00|770.00|0.73|7.00|150.00"))
         Assert.DoesNotContain("No Location allocated", rows)
     End Sub
+
+    <Fact>
+    Public Sub StandardCostingHeadsTheCostColumnStdCost()
+        RunReport(Months(10, 2026, 12, 2026),
+                  Dialog("FilterITSM", Sub(f)
+                                           SetOptions(CType(f, FilterITSM), Sub(o) o.OptStdCost.Checked = True)
+                                           f.BeginInvoke(Sub() Click(f, "CmdOK"))
+                                       End Sub),
+                  TickAll("FilterTickBoxes"),
+                  SaveAs("ItsItmStd"))
+        RowAt(SheetRows("ItsItmStd"), "Item|Description|Sales|Cost of Sales|Margin $|Margin %|Units|Std Cost")
+    End Sub
 End Class

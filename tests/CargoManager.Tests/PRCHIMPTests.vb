@@ -61,6 +61,17 @@ Public Class PRCHIMPTests
                                            End Sub))
     End Function
 
+    ''' <summary>Fills step 2 once every line matched: the Wellington Depot location and the Wellington category.</summary>
+    Private Shared Function Step2() As Answer
+        Return Dialog("FilterPurchOrders", WhenReady(Function(p) p.PnlStep2.Visible,
+                                           Sub(p)
+                                               Assert.Contains("Every line matches an Inventory Item", p.LblSummary.Text)
+                                               p.CmbLocation.SelectedIndex = p.CmbLocation.Items.Cast(Of Object).ToList().FindIndex(Function(i) i.ToString() = "Wellington Depot")
+                                               p.CmbCategory.SelectedIndex = p.CmbCategory.Items.Cast(Of Object).ToList().FindIndex(Function(i) i.ToString() = "Wellington")
+                                               Click(p, "CmdOK")
+                                           End Sub))
+    End Function
+
     Private Shared Function Records(ByVal kind As String) As JArray
         Return CType(JObject.Parse(File.ReadAllText(Path.Combine(Folder, "CompanyFiles", "CargoSample.json")))("Records")(kind), JArray)
     End Function
@@ -74,15 +85,7 @@ Public Class PRCHIMPTests
         ResetData()
         Dim file = OrderBook("SupplOrder", "TX-200|10|80.5", "TX-210|6|38", "KIT-01|2|295")
         RunJob(Sub(main) main.MnuToolPurchImport.PerformClick(),
-               Step1(file),
-               Dialog("FilterPurchOrders", WhenReady(Function(p) p.PnlStep2.Visible,
-                                           Sub(p)
-                                               Assert.Contains("Every line matches an Inventory Item", p.LblSummary.Text)
-                                               p.CmbLocation.SelectedIndex = p.CmbLocation.Items.Cast(Of Object).ToList().FindIndex(Function(i) i.ToString() = "Wellington Depot")
-                                               p.CmbCategory.SelectedIndex = p.CmbCategory.Items.Cast(Of Object).ToList().FindIndex(Function(i) i.ToString() = "Wellington")
-                                               Click(p, "CmdOK")
-                                           End Sub)),
-               Reply(DialogResult.Yes))
+               Step1(file), Step2(), Reply(DialogResult.Yes))
         Assert.Contains(Messages, Function(m) m.StartsWith("A new Purchase Order has been added") AndAlso m.EndsWith("for 3 Items"))
         Dim po = Records("ItemPurchaseOrder").Single(Function(o) CStr(o("Number")) = "PO-9001")
         Assert.Equal("KIWTEX", CStr(po("Supplier")("DisplayID")))
@@ -115,5 +118,27 @@ Public Class PRCHIMPTests
         Assert.Contains("The Item TX-999 in your Excel file is not in Inventory", Messages)
         Assert.Contains("Some Items not found in Inventory - unable to continue", Messages)
         Assert.Equal(before, Records("ItemPurchaseOrder").Count)
+    End Sub
+
+    <Fact>
+    Public Sub CodesInOtherCaseOrOfManyCharactersBecomeOrderLinesAndTheOrderKeepsItsTaxBasisAndCategory()
+        ResetData()
+        ' A code of 17 characters, two of the three items sold tax-inclusive, and a first page of
+        ' categories that ends before Wellington.
+        EditData(Sub(r)
+                     r("Item").Single(Function(i) CStr(i("Number")) = "TX-210")("Number") = "SHADE-CLOTH-3X10M"
+                     For Each code In {"TX-200", "KIT-01"}
+                         r("Item").Single(Function(i) CStr(i("Number")) = code)("SellingDetails")("IsTaxInclusive") = True
+                     Next
+                     For n = 0 To 399
+                         CType(r("Category"), JArray).Add(New JObject From {{"UID", Guid.NewGuid().ToString()}, {"DisplayID", "CAT" & n.ToString("000")}, {"Name", "Branch " & n}, {"IsActive", True}})
+                     Next
+                 End Sub)
+        Dim file = OrderBook("SupplOrderCodes", "tx-200|10|80.5", "SHADE-CLOTH-3X10M|6|38", "KIT-01|2|295")
+        RunJob(Sub(main) main.MnuToolPurchImport.PerformClick(), Step1(file), Step2(), Reply(DialogResult.Yes))
+        Dim po = Records("ItemPurchaseOrder").Single(Function(o) CStr(o("Number")) = "PO-9001")
+        Assert.Equal({"KIT-01|2", "SHADE-CLOTH-3X10M|6", "TX-200|10"}, po("Lines").Select(Function(l) CStr(l("Item")("Number")) & "|" & CDec(l("BillQuantity"))).ToArray())
+        Assert.True(CBool(po("IsTaxInclusive")))
+        Assert.Equal(UidOf("Category", "DisplayID", "WLG"), CStr(po("Category")("UID")))
     End Sub
 End Class

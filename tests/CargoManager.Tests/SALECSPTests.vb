@@ -149,4 +149,17 @@ Public Class SALECSPTests
         Assert.Contains(Messages, Function(m) m.StartsWith("An error has occurred - "))
         Assert.DoesNotContain(Messages, Function(m) m.Contains("file has been created"))
     End Sub
+
+    <Fact>
+    Public Sub BudgetNotesFollowedByOtherTextStillAverageTheBudgetGP()
+        ResetData()
+        EditData(Sub(r)
+                     Dim c = r("Customer").Single(Function(x) CStr(x("DisplayID")) = "AKLHW")
+                     c("Notes") = CStr(c("Notes")) & vbCrLf & "Call before delivery"
+                 End Sub)
+        RunReport(Months(10, 2026, 12, 2026), Filter(False, " All Salespersons", False), ToExcel,
+                  Reply(DialogResult.Yes), SaveAs("SaleCspNotes"))
+        Dim rows = SheetRows("SaleCspNotes")
+        Assert.EndsWith("|42000.00|0.31|-36206.50", rows(RowAt(rows, "|Budget Variance") + 2))
+    End Sub
 End Class

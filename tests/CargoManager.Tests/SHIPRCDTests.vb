@@ -143,4 +143,33 @@ Public Class SHIPRCDTests
                       "SH-102|08/12/2026|Tom Reid|Kiwi Textiles Ltd|Booked|Lyttelton|05/02/2027|ANL|CN-5502|ANLU7654321|ANL Wangaratta|77S|3515.00|BILL"},
                      rows.Skip(first + 1).Where(Function(r) r <> "").ToArray())
     End Sub
+
+    <Fact>
+    Public Sub EachShipmentsOrderTableStartsWithItsOwnLinesAndSummaryOnNewPagesKeepsItsHeadings()
+        ResetData()
+        ' Inward in detail: SH-201 has no purchase, SH-101 lists order 401 and SH-102 order 402, each
+        ' table with its own lines first.
+        Dim answers = Options(False, True, True).ToList()
+        answers.AddRange(ChooseShippingFile(MakeShippingRecords("ShipRecords")))
+        answers.AddRange({Months(12, 2026, 12, 2026), TickAll("FilterTickBoxes"), SaveAs("ShipRcdIn")})
+        RunJob(Sub(main) main.MnuRptShipStatus.PerformClick(), answers.ToArray())
+        Dim rows = SheetRows("ShipRcdIn").Where(Function(r) r <> "").ToList()
+        Dim tables = Enumerable.Range(0, rows.Count).Where(Function(i) rows(i) = "Date|ID No|Item Number|Description|Location|Quantity|Price|Total|Type").ToList()
+        Assert.Equal({"", "00000401", "00000402"}, tables.Select(Function(i) rows(i + 1).Split("|"c)(1)).ToArray())
+
+        ' The summary with a new page for each record still heads its columns.
+        answers = Options(False, False, True).ToList()
+        answers.AddRange(ChooseShippingFile(MakeShippingRecords("ShipRecords")))
+        answers.AddRange({Months(12, 2026, 12, 2026),
+                          Dialog("FilterTickBoxes", Sub(f)
+                                                        CType(f, FilterTickBoxes).ChkNewPage.Checked = True
+                                                        Click(f, "CmdAll")
+                                                        Click(f, "Exit_Renamed")
+                                                    End Sub),
+                          SaveAs("ShipRcdNewPage")})
+        RunJob(Sub(main) main.MnuRptShipStatus.PerformClick(), answers.ToArray())
+        rows = SheetRows("ShipRcdNewPage")
+        Dim first = RowAt(rows, "Shipping Company|Consignment No|Container No|Vessel Name|Voyage No|Total|Type")
+        Assert.StartsWith("SH-201|", rows(first + 1))
+    End Sub
 End Class
