@@ -14,6 +14,14 @@ Public Class ITSITMTests
         change(o)
     End Sub
 
+    ''' <summary>Answers FilterITSM with SetOptions and the given changes, then OK.</summary>
+    Private Shared Function Filter(ByVal change As Action(Of FilterITSM)) As Answer
+        Return Dialog("FilterITSM", Sub(f)
+                                       SetOptions(CType(f, FilterITSM), change)
+                                       f.BeginInvoke(Sub() Click(f, "CmdOK"))
+                                   End Sub)
+    End Function
+
     <Fact>
     Public Sub SalesByItemListsTheCustomersOfEachChosenItemWithTotals()
         RunReport(Months(10, 2026, 12, 2026),
@@ -93,10 +101,7 @@ Public Class ITSITMTests
     <Fact>
     Public Sub TheDeductionFormatChargesTheDeductionPerUnitSold()
         RunReport(Months(10, 2026, 12, 2026),
-                  Dialog("FilterITSM", Sub(f)
-                                           SetOptions(CType(f, FilterITSM), Sub(o) o.ChkDeduction.Checked = True)
-                                           f.BeginInvoke(Sub() Click(f, "CmdOK"))
-                                       End Sub),
+                  Filter(Sub(o) o.ChkDeduction.Checked = True),
                   Dialog("DefineDeduction", Sub(f)
                                                 Dim d = CType(f, DefineDeduction)
                                                 d.TxtName.Text = "Levy"
@@ -119,10 +124,7 @@ Public Class ITSITMTests
         Assert.Contains("Grand Total||11490.96||||||127.50|11363.46|51.00|222.81", rows)
         ' The next run without the deduction shows the cost columns again.
         RunReport(Months(10, 2026, 12, 2026),
-                  Dialog("FilterITSM", Sub(f)
-                                           SetOptions(CType(f, FilterITSM), Sub(o) Return)
-                                           Click(f, "CmdOK")
-                                       End Sub),
+                  Filter(Sub(o) Return),
                   TickAll("FilterTickBoxes"),
                   SaveAs("ItsItm"))
         Assert.Contains("Grand Total||11490.96|5912.00|5578.96|0.94|51.00|115.92", SheetRows("ItsItm"))
@@ -131,10 +133,7 @@ Public Class ITSITMTests
     <Fact>
     Public Sub SummariseByLocationTotalsEachItemsSalesAtEachLocation()
         RunReport(Months(10, 2026, 12, 2026),
-                  Dialog("FilterITSM", Sub(f)
-                                           SetOptions(CType(f, FilterITSM), Sub(o) o.OptSummLocn.Checked = True)
-                                           Click(f, "CmdOK")
-                                       End Sub),
+                  Filter(Sub(o) o.OptSummLocn.Checked = True),
                   TickAll("FilterTickBoxes"),
                   SaveAs("ItsItmLocn"))
         Dim rows = SheetRows("ItsItmLocn").Where(Function(r) r <> "").ToList()
@@ -160,10 +159,7 @@ Public Class ITSITMTests
                       "Grand Total||||11490.96|5912.00|5578.96|0.94|51.00|115.92"}, rows.Skip(first + 1).ToArray())
         ' Sorting by location puts each item's customers under the location they were sold from.
         RunReport(Months(10, 2026, 12, 2026),
-                  Dialog("FilterITSM", Sub(f)
-                                           SetOptions(CType(f, FilterITSM), Sub(o) o.OptSortLocn.Checked = True)
-                                           Click(f, "CmdOK")
-                                       End Sub),
+                  Filter(Sub(o) o.OptSortLocn.Checked = True),
                   TickAll("FilterTickBoxes"),
                   SaveAs("ItsItmSortLocn"))
         rows = SheetRows("ItsItmSortLocn")
@@ -175,10 +171,7 @@ Public Class ITSITMTests
     <Fact>
     Public Sub StandardCostingHeadsTheCostColumnStdCost()
         RunReport(Months(10, 2026, 12, 2026),
-                  Dialog("FilterITSM", Sub(f)
-                                           SetOptions(CType(f, FilterITSM), Sub(o) o.OptStdCost.Checked = True)
-                                           f.BeginInvoke(Sub() Click(f, "CmdOK"))
-                                       End Sub),
+                  Filter(Sub(o) o.OptStdCost.Checked = True),
                   TickAll("FilterTickBoxes"),
                   SaveAs("ItsItmStd"))
         RowAt(SheetRows("ItsItmStd"), "Item|Description|Sales|Cost of Sales|Margin $|Margin %|Units|Std Cost")

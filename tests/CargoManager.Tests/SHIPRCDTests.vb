@@ -51,6 +51,17 @@ Public Module ShippingSteps
 End Module
 
 Public Class SHIPRCDTests
+    ''' <summary>
+    ''' The inward summary's December shipments from MakeShippingRecords. SH-090 started in September.
+    ''' Totals are the sheet's Total plus the lines of the purchase orders and bills listed under each
+    ''' shipment (SH-101: 350 + order 401; SH-102: order 402 and bill 304); SH-201's sale order is no
+    ''' purchase. Sorted by type, then shipment.
+    ''' </summary>
+    Private Shared ReadOnly InwardSummary As String() =
+        {"SH-201|02/12/2026|Tom Reid|Wellington Trade Centre Ltd|Loading|Wellington|18/12/2026|Mainfreight|CN-6001|MFTU5550001|Truck 12|80N|0.00",
+         "SH-101|04/12/2026|Ann Lee|Pacific Metalworks Inc|In Transit|Auckland|20/01/2027|Maersk Line|CN-5501|MSKU1234567|Maersk Elba|612E|7858.48|ORDER",
+         "SH-102|08/12/2026|Tom Reid|Kiwi Textiles Ltd|Booked|Lyttelton|05/02/2027|ANL|CN-5502|ANLU7654321|ANL Wangaratta|77S|3515.00|BILL"}
+
     ''' <summary>Answers FilterShipping (sorted by shipping record) and its PrintOptions.</summary>
     Private Shared Function Options(ByVal outward As Boolean, ByVal detail As Boolean, ByVal includeItems As Boolean) As Answer()
         Return {Dialog("FilterShipping", Sub(f)
@@ -75,13 +86,7 @@ Public Class SHIPRCDTests
         Assert.Contains("Please provide a Shipping Record file name", Messages)
         Dim rows = SheetRows("ShipRcd")
         Dim first = RowAt(rows, "Shipping Company|Consignment No|Container No|Vessel Name|Voyage No|Total|Type")
-        ' SH-090 started in September. Totals are the sheet's Total plus the lines of the purchase
-        ' orders and bills listed under each shipment (SH-101: 350 + order 401; SH-102: order 402 and
-        ' bill 304); SH-201's sale order is no purchase. Sorted by type, then shipment.
-        Assert.Equal({"SH-201|02/12/2026|Tom Reid|Wellington Trade Centre Ltd|Loading|Wellington|18/12/2026|Mainfreight|CN-6001|MFTU5550001|Truck 12|80N|0.00",
-                      "SH-101|04/12/2026|Ann Lee|Pacific Metalworks Inc|In Transit|Auckland|20/01/2027|Maersk Line|CN-5501|MSKU1234567|Maersk Elba|612E|7858.48|ORDER",
-                      "SH-102|08/12/2026|Tom Reid|Kiwi Textiles Ltd|Booked|Lyttelton|05/02/2027|ANL|CN-5502|ANLU7654321|ANL Wangaratta|77S|3515.00|BILL"},
-                     rows.Skip(first + 1).Where(Function(r) r <> "").ToArray())
+        Assert.Equal(InwardSummary, rows.Skip(first + 1).Where(Function(r) r <> "").ToArray())
     End Sub
 
     <Fact>
@@ -138,10 +143,7 @@ Public Class SHIPRCDTests
         RunJob(Sub(main) main.MnuRptShipStatus.PerformClick(), answers.ToArray())
         Dim rows = SheetRows("ShipRcdGaps")
         Dim first = RowAt(rows, "Shipping Company|Consignment No|Container No|Vessel Name|Voyage No|Total|Type")
-        Assert.Equal({"SH-201|02/12/2026|Tom Reid|Wellington Trade Centre Ltd|Loading|Wellington|18/12/2026|Mainfreight|CN-6001|MFTU5550001|Truck 12|80N|0.00",
-                      "SH-101|04/12/2026|Ann Lee|Pacific Metalworks Inc|In Transit|Auckland|20/01/2027|Maersk Line|CN-5501|MSKU1234567|Maersk Elba|612E|7858.48|ORDER",
-                      "SH-102|08/12/2026|Tom Reid|Kiwi Textiles Ltd|Booked|Lyttelton|05/02/2027|ANL|CN-5502|ANLU7654321|ANL Wangaratta|77S|3515.00|BILL"},
-                     rows.Skip(first + 1).Where(Function(r) r <> "").ToArray())
+        Assert.Equal(InwardSummary, rows.Skip(first + 1).Where(Function(r) r <> "").ToArray())
     End Sub
 
     <Fact>
